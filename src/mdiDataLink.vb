@@ -135,6 +135,8 @@ Public Class mdiDataLink
             MsgBox("データ転送処理が正常終了しました。" & vbCrLf &
                    "各測定データを確認して下さい。", vbInformation)
 
+            ' 無効のままでは Mono で閉じられないため、有効に戻してから閉じる。
+            Me.Enabled = True
             Me.Close()
         Catch ex As Exception
             MsgBox("エラーが発生しました。" & vbCrLf &

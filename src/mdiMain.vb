@@ -50,7 +50,7 @@ Public Class mdiMain
 
             '深さ換算表読み込み
             M1S1toS2 = CLng(IniFileRead(INI_FILE_DAIKOUMOKU_DEPTHTABLE, "M1S1toS2", "30000", wIniFile))
-            DepthTableRead(IO.Path.Combine(Application.StartupPath, DEPTH_TABLE_FILE))
+            DepthTableRead(IO.Path.Combine(My.Application.Info.DirectoryPath, DEPTH_TABLE_FILE))
 
         Catch ex As Exception
             MsgBox("エラーが発生しました。", MsgBoxStyle.Critical)

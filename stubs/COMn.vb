@@ -2,7 +2,10 @@
 ' 元の外部モジュールはこの環境で手に入らないため、mdiDataLink が呼ぶメンバーだけを
 ' System.IO.Ports.SerialPort の上に書いたもの。
 ' COM n に当たるデバイスは環境変数 COMn（例: COM3=/tmp/meter-port）で指定する。
+' モデム制御線のない擬似端末（本体の代用品 meter.sh）は SerialPort で開けないため、
+' そのときはファイルとして開く。受信は別スレッドで読み、受信バッファにためる。
 Imports System.IO.Ports
+Imports System.Linq
 
 Public Module COMnPort
 
@@ -11,6 +14,8 @@ Public Module COMnPort
     Private fHandShaking As String = "No"
     Private fLastInBuffer As Integer
     Private fPortNo As Integer = -1
+    Private fStream As IO.Stream
+    Private ReadOnly fReceived As New List(Of Byte)
 
     ''' <summary>
     ''' 1: 失敗時にエラーを発生させる（開けないポートは 10011）。0: 発生させない。
@@ -32,11 +37,20 @@ Public Module COMnPort
         Set(value As Integer)
             COMnClose = 0
             Try
-                Dim wPort As New SerialPort(If(Environment.GetEnvironmentVariable("COM" & value), "COM" & value))
+                Dim wPath As String = If(Environment.GetEnvironmentVariable("COM" & value), "COM" & value)
+                Dim wPort As New SerialPort(wPath)
                 ApplySetting(wPort)
-                wPort.Open()
-                fPort = wPort
+                Try
+                    wPort.Open()
+                    fPort = wPort
+                    fStream = wPort.BaseStream
+                Catch ex As IO.IOException When IO.File.Exists(wPath)
+                    fStream = New IO.FileStream(wPath, IO.FileMode.Open, IO.FileAccess.ReadWrite)
+                End Try
                 fPortNo = value
+                Dim wStream As IO.Stream = fStream
+                Dim wReader As New Threading.Thread(Sub() Receive(wStream)) With {.IsBackground = True}
+                wReader.Start()
             Catch ex As Exception
                 If Xerror = 1 Then Err.Raise(10011, "COMn", "COM" & value & " を開けません。")
             End Try
@@ -49,7 +63,9 @@ Public Module COMnPort
     Public WriteOnly Property COMnClose As Integer
         Set(value As Integer)
             If fPort IsNot Nothing Then fPort.Close()
+            If fStream IsNot Nothing Then fStream.Close()
             fPort = Nothing
+            fStream = Nothing
             fPortNo = -1
         End Set
     End Property
@@ -91,8 +107,27 @@ Public Module COMnPort
         End Select
     End Sub
 
+    ''' <summary>
+    ''' 受信スレッド: ポートが閉じられるまで読み続ける
+    ''' </summary>
+    Private Sub Receive(pStream As IO.Stream)
+        Dim wBytes(4095) As Byte
+        Try
+            Do
+                Dim wCount As Integer = pStream.Read(wBytes, 0, wBytes.Length)
+                If wCount <= 0 OrElse pStream IsNot fStream Then Exit Do
+                SyncLock fReceived
+                    fReceived.AddRange(wBytes.Take(wCount))
+                End SyncLock
+            Loop
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Public Sub InBufferClear()
-        fPort.DiscardInBuffer()
+        SyncLock fReceived
+            fReceived.Clear()
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -100,7 +135,9 @@ Public Module COMnPort
     ''' </summary>
     Public ReadOnly Property InBuffer As Integer
         Get
-            fLastInBuffer = fPort.BytesToRead
+            SyncLock fReceived
+                fLastInBuffer = fReceived.Count
+            End SyncLock
             Return fLastInBuffer
         End Get
     End Property
@@ -112,12 +149,11 @@ Public Module COMnPort
         Get
             Dim wCount As Integer = fLastInBuffer
             If BinaryBytes > 0 Then wCount = Math.Min(wCount, BinaryBytes)
-            Dim wBytes(wCount - 1) As Byte
-            Dim wRead As Integer = 0
-            Do While wRead < wCount
-                wRead += fPort.Read(wBytes, wRead, wCount - wRead)
-            Loop
-            Return wBytes
+            SyncLock fReceived
+                Dim wBytes() As Byte = fReceived.Take(wCount).ToArray()
+                fReceived.RemoveRange(0, wCount)
+                Return wBytes
+            End SyncLock
         End Get
     End Property
 
