@@ -45,6 +45,7 @@ Public Module Program
     ''' </summary>
     Public Sub UI(pAction As Action, ParamArray pAnswers() As Action(Of Form))
         Seen.Clear()
+        Answers.Clear()
         For Each a In pAnswers
             Answers.Enqueue(a)
         Next
@@ -81,7 +82,13 @@ Public Module Program
     ''' 答えはタイマーの処理を終えてから実行する（答えが次のダイアログを開いても止まらないように）
     ''' </summary>
     Private Sub Reply(pAnswer As Action(Of Form), pForm As Form)
-        fMain.BeginInvoke(pAnswer, pForm)
+        fMain.BeginInvoke(New Action(Sub()
+                                         Try
+                                             pAnswer(pForm)
+                                         Catch ex As Exception
+                                             Console.WriteLine("ANSWER FAILED " & ex.Message)
+                                         End Try
+                                     End Sub))
     End Sub
 
     Private Function DialogText(pForm As Form) As String

@@ -30,3 +30,37 @@ Public Class TransferTests
     End Sub
 
 End Class
+
+Public Class TransferErrorTests
+
+    <Fact>
+    Public Sub 鉄筋径レコードは径のウィンドウを開き_不明な識別子は何も開かない()
+        Dim wFirst As Integer = gMeasurementDataCnt + 1
+        Transfer(Suitei(7, {3, 4, 13}) & " FFFF", Type(""), Type(""), Press("OK"))
+        With gReceptionData(wFirst)
+            Assert.Equal("FF02", .DataDiscernment)
+            Assert.Equal({3, 4, 13}, .DiameterData.Take(3).Select(Function(d) d.Diameter))
+            Assert.Equal(gMeasurementInformation.Measurer, .Measurer)
+        End With
+        Assert.IsType(Of mdiChildDiameter)(Main().mdiChildDiameterInstance)
+        Assert.Equal(wFirst, Main().mdiChildDiameterInstance.pMeasurementDataCnt)
+
+        Dim wCount As Integer = Main().MdiChildren.Length
+        Transfer("FF03 010000 0001 FFFF", Type(""), Type(""), Press("キャンセル"))
+        Assert.Equal(wCount, Main().MdiChildren.Length)
+        Assert.Equal(wFirst, gMeasurementDataCnt)
+    End Sub
+
+    <Fact>
+    Public Sub 受信がないとタイムアウトの表示で終わる()
+        Dim wTimeOut As Integer = gCOMPortSetting.TimeOut
+        gCOMPortSetting.TimeOut = 1
+        Try
+            Transfer("", Press("OK"), Press("キャンセル"))
+        Finally
+            gCOMPortSetting.TimeOut = wTimeOut
+        End Try
+        Assert.Contains(Seen, Function(s) s.Contains("タイムアウト"))
+    End Sub
+
+End Class

@@ -1,0 +1,61 @@
+Public Class ChildTests
+
+    Private Function Open(pValues As Integer()) As mdiChild
+        Transfer(Kaburi(21, pValues) & " FFFF", Type("試験"), Type("A"), Type("30"), Press("OK"))
+        Return Main().mdiChildInstance
+    End Function
+
+    Private Sub ClickMarker(pForm As mdiChild, pIndex As Integer, ParamArray pAnswers() As Action(Of Form))
+        Dim wData = gReceptionData(pForm.pMeasurementDataCnt).Data(pIndex)
+        UI(Sub() Raise(Find(Of PictureBox)(pForm, "pbJpeg"), "OnMouseClick",
+                       New MouseEventArgs(MouseButtons.Left, 1, CInt(wData.CoordinatesX) + 7, CInt(wData.CoordinatesY) + 7, 0)), pAnswers)
+    End Sub
+
+    <Fact>
+    Public Sub マーカーで端の削除と有効無効の切り替え_統計を計算し直す()
+        Dim wForm As mdiChild = Open({40, 30, 50, 60})
+        Dim i As Integer = wForm.pMeasurementDataCnt
+        '先頭を削除
+        ClickMarker(wForm, 0, Press("Yes"))
+        With gReceptionData(i)
+            Assert.Equal(3, .DataCnt)
+            Assert.Equal({30, 50, 60}, .Data.Take(3).Select(Function(d) d.DataValue))
+            Assert.Equal(30, .MinValue)
+            Assert.Equal(47, .AverageValue)
+        End With
+        '内側の測定データを無効にし、もう一度押して有効に戻す
+        ClickMarker(wForm, 1, Press("Yes"))
+        Assert.Equal(0, gReceptionData(i).Data(1).DataActiveFlg)
+        Assert.Equal(2, gReceptionData(i).DataActiveCnt)
+        Assert.Equal(45, gReceptionData(i).AverageValue)
+        Assert.False(gReceptionData(i).SaveFlg)
+        ClickMarker(wForm, 1, Press("Yes"))
+        Assert.Equal(3, gReceptionData(i).DataActiveCnt)
+        '先頭はもう削除できず、無効化になる
+        ClickMarker(wForm, 0, Press("No"))
+        Assert.Contains(Seen, Function(s) s.Contains("無効化"))
+    End Sub
+
+    <Fact>
+    Public Sub 一覧で鉄筋径を変えるとかぶり厚を換算し直す()
+        Dim wForm As mdiChild = Open({40, 30})
+        Dim i As Integer = wForm.pMeasurementDataCnt
+        Dim wGrid = Find(Of DataGridView)(wForm, "dgvMark")
+        UI(Sub()
+               wGrid.CurrentCell = wGrid(0, 1)
+               Raise(wGrid, "OnClick", EventArgs.Empty)
+           End Sub,
+           Sub(f)
+               Find(Of ComboBox)(f, "cbDiameter").SelectedIndex = 5
+               Press("OK")(f)
+           End Sub)
+        With gReceptionData(i)
+            Assert.Equal(6, .Data(1).Diameter)
+            Dim wDepth As Long = DepthCal(1, "D22", .Data(1).ADData1, .Data(1).ADData2, 0)
+            Assert.InRange(wDepth, 1, 180)
+            Assert.Equal(CInt(wDepth), .Data(1).DataValue)
+            Assert.Equal(Math.Max(40, wDepth), .MaxValue)
+        End With
+    End Sub
+
+End Class
