@@ -67,9 +67,9 @@ Public Module Program
                 Exit For
             End If
         Next
-        '新しいダイアログが2秒出ない場合は、いちばん上のダイアログに次の答えを渡す
+        '新しいダイアログが5秒出ない場合は、いちばん上のダイアログに次の答えを渡す
         fIdle += 1
-        If fIdle >= 20 AndAlso Answers.Count > 0 Then
+        If fIdle >= 50 AndAlso Answers.Count > 0 Then
             Dim wTop = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
             If wTop IsNot Nothing Then
                 fIdle = 0
