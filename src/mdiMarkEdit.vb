@@ -122,13 +122,14 @@ Public Class mdiMarkEdit
     End Sub
 
     Private Sub btキャンセル_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btキャンセル.Click
-        ' Cancel only hides, leaving pDiameter as the caller set it.
-        Me.Hide()
+        ' Cancel only closes, leaving pDiameter as the caller set it.
+        ' ShowDialog で開いた画面は Close しても破棄されない。Hide で終えると Mono では他の画面が無効のまま残る。
+        Me.Close()
     End Sub
 
     Private Sub btOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btOK.Click
         pDiameter = DiameterSelectedIndexs(cbDiameter.SelectedIndex)
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ''' <summary>

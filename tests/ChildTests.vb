@@ -58,4 +58,19 @@ Public Class ChildTests
         End With
     End Sub
 
+    <Fact>
+    Public Sub すべてを閉じると未保存のウィンドウだけ確かめ_キャンセルしたものは残る()
+        Dim wFirst As Integer = gMeasurementDataCnt + 1
+        Transfer(Kaburi(51, {40, 41}) & " " & Kaburi(52, {42}) & " FFFF", Type(""), Type(""), Type(""), Press("OK"))
+        '前の試験のウィンドウは保存済みにしておく
+        For i As Integer = 1 To wFirst - 1
+            gReceptionData(i).SaveFlg = True
+        Next
+        UI(Sub() Click(Main().mdiChildInstance, "tmFileMenuすべてを閉じる"), Press("Cancel"), Press("No"))
+        Assert.Equal(2, Seen.Where(Function(s) s.Contains("まだファイル保存されていません")).Count())
+        Dim wLeft = Main().MdiChildren
+        Assert.Equal(1, wLeft.Length)
+        Assert.Contains(CInt(wLeft(0).Tag), {wFirst, wFirst + 1})
+    End Sub
+
 End Class

@@ -9,7 +9,7 @@ Public Module Program
     Public ReadOnly Answers As New Queue(Of Action(Of Form))
     Public ReadOnly Seen As New List(Of String)
     Private fMain As Form
-    Private fTimer As Windows.Forms.Timer
+    Private fTimer As Threading.Timer
     Private ReadOnly fHandled As New HashSet(Of Form)
     Private fIdle As Integer
 
@@ -30,11 +30,12 @@ Public Module Program
                     Thread.Sleep(100)
                     fMain = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "mdiMain" AndAlso f.Visible)
                 Loop
-                fMain.Invoke(Sub()
-                                 fTimer = New Windows.Forms.Timer With {.Interval = 100}
-                                 AddHandler fTimer.Tick, AddressOf Answer
-                                 fTimer.Start()
-                             End Sub)
+                'Mono では Load の途中で Visible になるため、Load が終わるのを待つ
+                fMain.Invoke(New Action(Sub()
+                                        End Sub))
+                'Mono では閉じたモーダル画面のループがメッセージを待ち続け、その間は Windows.Forms.Timer も止まるため、
+                '別スレッドのタイマーから BeginInvoke で答える（そのメッセージでループも終わる）
+                fTimer = New Threading.Timer(Sub() fMain.BeginInvoke(New Action(AddressOf Answer)), Nothing, 100, 100)
             End If
             Return CType(fMain, mdiMain)
         End SyncLock
@@ -53,10 +54,7 @@ Public Module Program
         Assert.Empty(Answers)
     End Sub
 
-    Private Sub Answer(sender As Object, e As EventArgs)
-        'Mono のモーダルループはメッセージが届くまで閉じた画面を終えないため、毎回メッセージを送る
-        fMain.BeginInvoke(New Action(Sub()
-                                     End Sub))
+    Private Sub Answer()
         For Each wForm As Form In Application.OpenForms.Cast(Of Form).ToList()
             If wForm.Modal AndAlso wForm.Visible AndAlso Not fHandled.Contains(wForm) Then
                 fHandled.Add(wForm)

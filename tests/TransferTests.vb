@@ -53,6 +53,7 @@ Public Class TransferErrorTests
 
     <Fact>
     Public Sub 受信がないとタイムアウトの表示で終わる()
+        Main()
         Dim wTimeOut As Integer = gCOMPortSetting.TimeOut
         gCOMPortSetting.TimeOut = 1
         Try
