@@ -2,9 +2,10 @@ Public Class StartTests
 
     <Fact>
     Public Sub 起動で初期値を書き込み_設定と深さ換算表を読み込む()
-        Main()
-        Dim wKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_KEY)
-        Assert.Equal("115200", wKey.GetValue("BaudRate"))
+        'レジストリはプログラムが書き込むのと同じ UI スレッドで読む
+        Dim wBaudRate As Object = Nothing
+        UI(Sub() wBaudRate = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_KEY).GetValue("BaudRate"))
+        Assert.Equal("115200", wBaudRate)
         Assert.Equal(115200, gCOMPortSetting.BaudRate)
         Assert.Equal("Silicon Labs CP210", gCOMPortSetting.COMPortName)
         Assert.Equal("No", gCOMPortSetting.Handshake)
