@@ -3,7 +3,7 @@
 ' System.IO.Ports.SerialPort の上に書いたもの。
 ' COM n に当たるデバイスは環境変数 COMn（例: COM3=/tmp/meter-port）で指定する。
 ' モデム制御線のない擬似端末（本体の代用品 meter.sh）は SerialPort で開けないため、
-' そのときはファイルとして開く。受信は別スレッドで読み、受信バッファにためる。
+' /dev/tty 以外のパスはファイルとして開く。受信は別スレッドで読み、受信バッファにためる。
 Imports System.IO.Ports
 Imports System.Linq
 
@@ -38,15 +38,16 @@ Public Module COMnPort
             COMnClose = 0
             Try
                 Dim wPath As String = If(Environment.GetEnvironmentVariable("COM" & value), "COM" & value)
-                Dim wPort As New SerialPort(wPath)
-                ApplySetting(wPort)
-                Try
+                If IO.File.Exists(wPath) AndAlso Not wPath.StartsWith("/dev/tty") Then
+                    '擬似端末（SerialPort で開くと失敗し、開いたままの記述子を後でファイナライザーが閉じる）
+                    fStream = New IO.FileStream(wPath, IO.FileMode.Open, IO.FileAccess.ReadWrite)
+                Else
+                    Dim wPort As New SerialPort(wPath)
+                    ApplySetting(wPort)
                     wPort.Open()
                     fPort = wPort
                     fStream = wPort.BaseStream
-                Catch ex As IO.IOException When IO.File.Exists(wPath)
-                    fStream = New IO.FileStream(wPath, IO.FileMode.Open, IO.FileAccess.ReadWrite)
-                End Try
+                End If
                 fPortNo = value
                 Dim wStream As IO.Stream = fStream
                 Dim wReader As New Threading.Thread(Sub() Receive(wStream)) With {.IsBackground = True}

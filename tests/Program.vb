@@ -30,9 +30,10 @@ Public Module Program
                     Thread.Sleep(100)
                     fMain = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "mdiMain" AndAlso f.Visible)
                 Loop
-                'Mono では Load の途中で Visible になるため、Load が終わるのを待つ
-                fMain.Invoke(New Action(Sub()
-                                        End Sub))
+                'Mono では Load の前に Visible になるため、Load の最後の深さ換算表の読み込みまで待つ
+                Do While gDepthDataCnt = 0 AndAlso Now < wLimit
+                    Thread.Sleep(100)
+                Loop
                 'Mono では閉じたモーダル画面のループがメッセージを待ち続け、その間は Windows.Forms.Timer も止まるため、
                 '別スレッドのタイマーから BeginInvoke で答える（そのメッセージでループも終わる）
                 fTimer = New Threading.Timer(Sub() fMain.BeginInvoke(New Action(AddressOf Answer)), Nothing, 100, 100)
