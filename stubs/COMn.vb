@@ -63,8 +63,9 @@ Public Module COMnPort
     ''' </summary>
     Public WriteOnly Property COMnClose As Integer
         Set(value As Integer)
+            '擬似端末は受信スレッドが自分で閉じる（読み込み中に閉じると、同じ番号で次に開かれた
+            '記述子（CUPS への接続など）から受信スレッドが読んでしまうため）
             If fPort IsNot Nothing Then fPort.Close()
-            If fStream IsNot Nothing Then fStream.Close()
             fPort = Nothing
             fStream = Nothing
             fPortNo = -1
@@ -113,8 +114,14 @@ Public Module COMnPort
     ''' </summary>
     Private Sub Receive(pStream As IO.Stream)
         Dim wBytes(4095) As Byte
+        Dim wFile As IO.FileStream = TryCast(pStream, IO.FileStream)
         Try
             Do
+                '擬似端末は 100 ms ずつ待ち、その間に閉じられたら終わる
+                If wFile IsNot Nothing AndAlso Not Readable(wFile) Then
+                    If pStream IsNot fStream Then Exit Do
+                    Continue Do
+                End If
                 Dim wCount As Integer = pStream.Read(wBytes, 0, wBytes.Length)
                 If wCount <= 0 OrElse pStream IsNot fStream Then Exit Do
                 SyncLock fReceived
@@ -122,8 +129,26 @@ Public Module COMnPort
                 End SyncLock
             Loop
         Catch ex As Exception
+        Finally
+            If wFile IsNot Nothing Then wFile.Close()
         End Try
     End Sub
+
+    Private Structure PollFd
+        Public Fd As Integer
+        Public Events As Short
+        Public REvents As Short
+    End Structure
+
+    Private Declare Function poll Lib "libc" (pFds() As PollFd, pCount As UInteger, pTimeout As Integer) As Integer
+
+    ''' <summary>
+    ''' 読めるデータがある（または相手が閉じた）まで最大 100 ms 待つ
+    ''' </summary>
+    Private Function Readable(pFile As IO.FileStream) As Boolean
+        Dim wFds() As PollFd = {New PollFd With {.Fd = pFile.SafeFileHandle.DangerousGetHandle().ToInt32(), .Events = 1}}
+        Return poll(wFds, 1, 100) > 0
+    End Function
 
     Public Sub InBufferClear()
         SyncLock fReceived
