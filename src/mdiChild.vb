@@ -286,9 +286,7 @@ Public Class mdiChild
                     .Data(i).CoordinatesX = iCoordinatesX + 15 * i
                     .Data(i).CoordinatesY = iCoordinatesY + iMag * .Data(i).DataValue
                     '改行
-                    If i <> .DataCnt - 1 Then
-                        dgvMark.Rows.Add()
-                    End If
+                    dgvMark.Rows.Add()
                     '名称設定
                     dgvMark(0, i).Value = CStr(i + 1)                                       'No.
                     dgvMark(1, i).Value = .Data(i).DataValue                                '測定値

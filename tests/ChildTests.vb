@@ -41,6 +41,9 @@ Public Class ChildTests
         Dim wForm As mdiChild = Open({40, 30})
         Dim i As Integer = wForm.pMeasurementDataCnt
         Dim wGrid = Find(Of DataGridView)(wForm, "dgvMark")
+        '一覧には測定データがすべて並び、入力用の空の行はない
+        Assert.Equal({"40", "30"}, wGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+        Assert.Equal(2, wGrid.Rows.Count)
         UI(Sub()
                wGrid.CurrentCell = wGrid(0, 1)
                Raise(wGrid, "OnClick", EventArgs.Empty)
@@ -56,6 +59,42 @@ Public Class ChildTests
             Assert.Equal(CInt(wDepth), .Data(1).DataValue)
             Assert.Equal(Math.Max(40, wDepth), .MaxValue)
         End With
+    End Sub
+
+    <Fact>
+    Public Sub 被り厚の編集_範囲外と日付でない値は断り_受け付けた値は決まった形で未保存にする()
+        Dim wForm As mdiChild = Open({40})
+        Dim i As Integer = wForm.pMeasurementDataCnt
+        gReceptionData(i).SaveFlg = True
+        UI(Sub() Click(wForm, "tmEditMenuファイル番号"), Type("1000"), Press("OK"))
+        Assert.Contains(Seen, Function(s) s.Contains("0～999の間で入力"))
+        UI(Sub() Click(wForm, "tmEditMenu測定日付"), Type("2024/02/30"), Press("OK"))
+        Assert.Contains(Seen, Function(s) s.Contains("日付ではありません"))
+        Assert.Equal({"021", "2024/01/15"}, {gReceptionData(i).DataNo, gReceptionData(i).MeasurementDate})
+        Assert.True(gReceptionData(i).SaveFlg)
+        UI(Sub() Click(wForm, "tmEditMenuファイル番号"), Type("7"))
+        UI(Sub() Click(wForm, "tmEditMenu測定日付"), Type("2024/3/5"))
+        Assert.Equal({"007", "2024/03/05"}, {gReceptionData(i).DataNo, gReceptionData(i).MeasurementDate})
+        Assert.False(gReceptionData(i).SaveFlg)
+    End Sub
+
+    <Fact>
+    Public Sub 鉄筋径の編集_数字でない番号と時刻でない値は断り_受け付けた値は決まった形で未保存にする()
+        Transfer(Suitei(22, {2}) & " FFFF", Type("試験"), Type("B"), Press("OK"))
+        Dim wForm As mdiChildDiameter = Main().mdiChildDiameterInstance
+        Dim i As Integer = wForm.pMeasurementDataCnt
+        gReceptionData(i).SaveFlg = True
+        UI(Sub() Click(wForm, "tmEditMenuファイル番号"), Type("abc"), Press("OK"))
+        Assert.Contains(Seen, Function(s) s.Contains("0～999の間の数字で入力"))
+        UI(Sub() Click(wForm, "tmEditMenu測定時刻"), Type("25:00:00"), Press("OK"))
+        Assert.Contains(Seen, Function(s) s.Contains("時刻ではありません"))
+        Assert.Equal({"022", "11:30:00"}, {gReceptionData(i).DataNo, gReceptionData(i).MeasurementTime})
+        Assert.True(gReceptionData(i).SaveFlg)
+        UI(Sub() Click(wForm, "tmEditMenuファイル番号"), Type("7"))
+        UI(Sub() Click(wForm, "tmEditMenu作成日付"), Type("2025/1/2"))
+        UI(Sub() Click(wForm, "tmEditMenu測定時刻"), Type("13:05"))
+        Assert.Equal({"007", "2025/01/02", "13:05:00"}, {gReceptionData(i).DataNo, gReceptionData(i).MakeDate, gReceptionData(i).MeasurementTime})
+        Assert.False(gReceptionData(i).SaveFlg)
     End Sub
 
     <Fact>

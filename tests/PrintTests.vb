@@ -4,22 +4,29 @@ Imports System.Diagnostics
 Public Class PrintTests
 
     ''' <summary>
-    ''' ウィンドウの 印刷 を押し、印刷ダイアログは OK で答え、出力された PDF の各ページの白でない画素の割合を返す
+    ''' ウィンドウの 印刷 を押し、印刷ダイアログは OK で答え、出力された PDF の各ページの白でない画素の割合を返す。
+    ''' PDF は出力先（tests/run.sh が渡す PDF_DIR）から読んで消し、前からあるファイルには触れない
     ''' </summary>
     Private Function Print(pForm As Form) As Double()
-        Dim wDir As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
-        If IO.Directory.Exists(wDir) Then IO.Directory.Delete(wDir, True)
+        Dim wDir As String = Environment.GetEnvironmentVariable("PDF_DIR")
+        Dim wExisted As Boolean = IO.Directory.Exists(wDir)
+        Dim wBefore As String() = If(wExisted, IO.Directory.GetFiles(wDir), {})
         UI(Sub() Click(pForm, "tmFileMenu印刷"), Press("OK"), Press("OK"))
         Assert.Contains(Seen, Function(s) s.Contains("印刷が完了しました。"))
         '印刷待ちがなくなり、PDF が出るまで待つ
         Dim wLimit As Date = Now.AddSeconds(60)
-        Do While (Run("lpstat", "-o") <> "" OrElse Not IO.Directory.Exists(wDir)) AndAlso Now < wLimit
+        Dim wNew As String() = {}
+        Do While (Run("lpstat", "-o") <> "" OrElse wNew.Length = 0) AndAlso Now < wLimit
             Threading.Thread.Sleep(500)
+            If IO.Directory.Exists(wDir) Then wNew = IO.Directory.GetFiles(wDir).Except(wBefore).ToArray()
         Loop
-        For Each f In IO.Directory.GetFiles(wDir, "*.pdf")
-            Run("pdftoppm", "-r 20 -gray """ & f & """ """ & IO.Path.Combine(wDir, "page") & """")
+        Dim wPageDir As String = TempDir()
+        For Each f In wNew
+            Run("pdftoppm", "-r 20 -gray """ & f & """ """ & IO.Path.Combine(wPageDir, "page") & """")
+            IO.File.Delete(f)
         Next
-        Dim wPages As String() = IO.Directory.GetFiles(wDir, "page*.pgm").OrderBy(Function(p) p).ToArray()
+        If Not wExisted AndAlso wNew.Length > 0 Then IO.Directory.Delete(wDir)
+        Dim wPages As String() = IO.Directory.GetFiles(wPageDir, "page*.pgm").OrderBy(Function(p) p).ToArray()
         Return wPages.Select(Function(p)
                                  Dim b As Byte() = IO.File.ReadAllBytes(p)
                                  Return b.Count(Function(x) x < 250) / b.Length
