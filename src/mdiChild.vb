@@ -95,7 +95,7 @@ Public Class mdiChild
     ''' <remarks></remarks>
     Private Sub mdiChild_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Cancel is the default button and keeps the window open. Yes saves through
-        ' mdiMain.TDLfileSave and then closes. No closes without saving.
+        ' mdiMain.TDLfileSave and closes only when the save succeeds. No closes without saving.
         Dim iret As MsgBoxResult
 
         '保存フラグのチェック
@@ -113,6 +113,8 @@ Public Class mdiChild
                         "ファイル保存が正常終了しました。" & ControlChars.CrLf & _
                         "TDLファイルを確認して下さい。" _
                         , MsgBoxStyle.Information)
+                Else
+                    e.Cancel = True         '保存できなかった場合は閉じない
                 End If
             End If
         End If
@@ -156,6 +158,7 @@ Public Class mdiChild
 
             With gReceptionData(fMeasurementDataCnt)
                 '初期化
+                If pbJpeg.Image IsNot Nothing Then pbJpeg.Image.Dispose()
                 pbJpeg.Image = Nothing                          'Imageクリア
                 dgvMark.Rows.Clear()                            'dgvMark Clear
                 'PictureBox幅設定
@@ -363,8 +366,8 @@ Public Class mdiChild
         If Trim(sData) <> "" Then
             If IsNumeric(sData) = True Then
                 ' Stored as three digits, so 7 becomes "007". IsNumeric also accepts decimals,
-                ' which CInt rounds before the range check.
-                If 0 <= CInt(sData) And CInt(sData) <= 999 Then
+                ' which are rounded as CInt would before the range check.
+                If 0 <= Math.Round(CDbl(sData)) And Math.Round(CDbl(sData)) <= 999 Then
                     gReceptionData(fMeasurementDataCnt).DataNo = Format(CInt(sData), "000")
                 Else
                     MsgBox("ファイル番号は0～999の間で入力してください。", vbExclamation + vbOKOnly, "数字入力不正")
@@ -598,7 +601,7 @@ Public Class mdiChild
         If Trim(sData) <> "" Then
             If IsNumeric(sData) = True Then
                 ' The upper bound 180 matches the deepest grid line at scale 1.
-                If 0 <= CInt(sData) And CInt(sData) <= 180 Then
+                If 0 <= Math.Round(CDbl(sData)) And Math.Round(CDbl(sData)) <= 180 Then
                     gReceptionData(fMeasurementDataCnt).SettingAllowancePuttingOnThickness = CInt(sData)
                 Else
                     MsgBox("許容かぶり厚は0～180の間で入力してください。", vbExclamation + vbOKOnly, "数字入力不正")
@@ -694,10 +697,10 @@ Public Class mdiChild
                 "ファイル保存が正常終了しました。" & ControlChars.CrLf & _
                 "TDLファイルを確認して下さい。" _
                 , MsgBoxStyle.Information)
-        End If
 
-        'タイトル表示
-        Me.Text = gReceptionData(fMeasurementDataCnt).TDLFileName
+            'タイトル表示
+            Me.Text = gReceptionData(fMeasurementDataCnt).TDLFileName
+        End If
 
     End Sub
 
@@ -811,14 +814,6 @@ Public Class mdiChild
                             msgRet = MsgBox("測定データ " & i + 1 & " を削除します。" & ControlChars.CrLf & "よろしいですか？", vbDefaultButton2 + vbQuestion + vbYesNo, "削除確認")
                             If msgRet = MsgBoxResult.No Then Exit Sub
 
-                            If i + 1 = 1 Then
-                                '最初のマーカーが削除された！
-                                isFirstMakerDeleted = True
-                            ElseIf i + 1 = .DataCnt Then
-                                '最後のマーカーが削除された！
-                                isLastMakerDeleted = True
-                            End If
-
                             '測定データが０個になる場合はエラー
                             If .DataCnt - 1 <= 0 Then
                                 MsgBox("測定データは1個以上必要です。", vbExclamation + vbOKOnly, "測定データ数確認")
@@ -829,6 +824,14 @@ Public Class mdiChild
                             If .DataActiveCnt - 1 <= 0 Then
                                 MsgBox("有効な測定データは1個以上必要です。", vbExclamation + vbOKOnly, "有効測定データ数確認")
                                 Exit Sub
+                            End If
+
+                            If i + 1 = 1 Then
+                                '最初のマーカーが削除された！
+                                isFirstMakerDeleted = True
+                            ElseIf i + 1 = .DataCnt Then
+                                '最後のマーカーが削除された！
+                                isLastMakerDeleted = True
                             End If
 
                             ' Shifts later readings down and shrinks DataCnt. Indexes and stored
@@ -1044,7 +1047,7 @@ Public Class mdiChild
             ' advances iPage itself.
             With gReceptionData(fMeasurementDataCnt)
                 'ページ数計算
-                iMaxPage = Int(Math.Abs(.DataCnt / 25) * -1) * (Math.Sign(.DataCnt / 25) * -1)
+                iMaxPage = Math.Max(Int(Math.Abs(.DataCnt / 25) * -1) * (Math.Sign(.DataCnt / 25) * -1), 1)
                 iPage = 1
                 iEndPage = iMaxPage
 
@@ -1069,6 +1072,7 @@ Public Class mdiChild
                 ' chooses is read back after the dialog closes.
                 PDL.PrinterSettings.FromPage = iPage
                 PDL.PrinterSettings.ToPage = iMaxPage
+                PDL.PrinterSettings.MaximumPage = iMaxPage
                 '印刷ダイアログをWindowsの物にする 
                 PDL.UseEXDialog = True
 
@@ -1225,12 +1229,12 @@ Public Class mdiChild
                         If .Data(iStartCnt + i - 1).DataValue < 100 Then
                             g.DrawString(.Data(iStartCnt + i - 1).DataValue, MSUIGothic8RFnt, Brushes.Red, iXoffs + 1 + 15 * i, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15)
                             ' Only the last two characters of the diameter text are printed, to
-                            ' fit the 15 px column.
-                            g.DrawString(clsString.Right(fsExpectationReinforcedConcreteDiameter(.Data(iStartCnt + i - 1).Diameter), 2), MSUIGothic8RFnt, Brushes.Red, iXoffs + 1 + 15 * i, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15 + 10 + 10)
+                            ' fit the 15 px column. Mode "-" prints 自 and 動 instead, as below.
+                            g.DrawString(If(fIndextoMode(.Data(iStartCnt + i - 1).Mode) = "-", "自" & vbCrLf & "動", clsString.Right(fsExpectationReinforcedConcreteDiameter(.Data(iStartCnt + i - 1).Diameter), 2)), MSUIGothic8RFnt, Brushes.Red, iXoffs + 1 + 15 * i, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15 + 10 + 10)
                             g.DrawString(fIndextoMode(.Data(iStartCnt + i - 1).Mode), MSUIGothic8RFnt, Brushes.Red, iXoffs + 1 + 15 * i, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15 + 10)
                         Else
                             g.DrawString(.Data(iStartCnt + i - 1).DataValue, MSUIGothic8RFnt, Brushes.Red, iXoffs + 15 * i - 2, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15)
-                            g.DrawString(clsString.Right(fsExpectationReinforcedConcreteDiameter(.Data(iStartCnt + i - 1).Diameter), 2), MSUIGothic8RFnt, Brushes.Red, iXoffs + 15 * i - 2, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15 + 10 + 10)
+                            g.DrawString(If(fIndextoMode(.Data(iStartCnt + i - 1).Mode) = "-", "自" & vbCrLf & "動", clsString.Right(fsExpectationReinforcedConcreteDiameter(.Data(iStartCnt + i - 1).Diameter), 2)), MSUIGothic8RFnt, Brushes.Red, iXoffs + 15 * i - 2, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15 + 10 + 10)
                             g.DrawString(fIndextoMode(.Data(iStartCnt + i - 1).Mode), MSUIGothic8RFnt, Brushes.Red, iXoffs + 15 * i - 2, iYoffs + iMag * .Data(iStartCnt + i - 1).DataValue + 15 + 10)
                         End If
                     Else
@@ -1341,7 +1345,7 @@ Public Class mdiChild
         Dim iAverageValue As Integer    '平均値
         Dim dSum As Double              '合計
 
-        Console.WriteLine("dgvMark.CurrentCell.RowIndex = " & dgvMark.CurrentCell.RowIndex)
+        Console.WriteLine("dgvMark.CurrentCell.RowIndex = " & dgvMark.CurrentCell?.RowIndex)
 
         Try
             If dgvMark.CurrentCell.RowIndex = -1 Then Exit Sub
@@ -1376,6 +1380,7 @@ Public Class mdiChild
                 '変更がない場合はdataを更新しない
                 If iMode = fdSub.pMode And iDiameter = fdSub.pDiameter Then
                     fdSub.Close()
+                    fdSub.Dispose()
                     Exit Sub
                 End If
 
@@ -1398,6 +1403,7 @@ Public Class mdiChild
                 End If
 
                 fdSub.Close()
+                fdSub.Dispose()
 
             End With
 
@@ -1431,6 +1437,9 @@ Public Class mdiChild
                 If DrawPicture() = False Then
                     Me.Close()
                 End If
+
+                '未保存フラグ設定
+                .SaveFlg = False
 
             End With
         Catch ex As Exception

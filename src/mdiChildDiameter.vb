@@ -84,7 +84,7 @@ Public Class mdiChildDiameter
         '保存確認
         If Not (gReceptionData(fMeasurementDataCnt).SaveFlg) Then
             ' DefaultButton3 makes Cancel the default, so pressing Enter keeps the window open. No
-            ' closes without saving. Yes closes even when TDLfileSave returns False.
+            ' closes without saving. Yes closes only when TDLfileSave returns True.
             Dim Kekka As MsgBoxResult = MsgBox("閉じようとしている測定データはまだファイル保存されていません。" & vbCrLf & _
                                                 "保存してから閉じますか？", _
                                                 (MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton3))
@@ -94,6 +94,8 @@ Public Class mdiChildDiameter
                 If Kekka = MsgBoxResult.Yes Then
                     If mdiMain.TDLfileSave(fMeasurementDataCnt) Then
                         MsgBox("ファイル保存が正常終了しました。" & vbCrLf & "TDLファイルを確認して下さい。", MsgBoxStyle.Information)
+                    Else
+                        e.Cancel = True                 '保存できなかった場合は閉じない
                     End If
                 End If
             End If
@@ -126,6 +128,7 @@ Public Class mdiChildDiameter
             sBottom = 83          '上段の位置
 
             With gReceptionData(fMeasurementDataCnt)
+                If pbJpeg.Image IsNot Nothing Then pbJpeg.Image.Dispose()
                 pbJpeg.Image = Nothing
                 ' Each measurement takes a 50-pixel column after the 120-pixel label block, plus a
                 ' 10-pixel margin. For 20 items that is 120 + 1000 + 10 = 1130, so the picture is
@@ -202,7 +205,7 @@ Public Class mdiChildDiameter
                 ' IsNumeric also accepts decimals, and CInt rounds them to even: "12.5" becomes 12
                 ' and is stored as "012". The number is always stored as three digits, for example
                 ' 7 as "007".
-                If (0 <= CInt(sNewNo)) And (CInt(sNewNo) <= 999) Then                       ' 範囲外の場合はエラー表示
+                If (0 <= Math.Round(CDbl(sNewNo))) And (Math.Round(CDbl(sNewNo)) <= 999) Then                       ' 範囲外の場合はエラー表示
                     gReceptionData(fMeasurementDataCnt).DataNo = Format(CInt(sNewNo), "000")
                 Else
                     MsgBox("ファイル番号は0～999の間で入力してください。", vbExclamation + vbOKOnly, "数字入力不正")
@@ -407,9 +410,8 @@ Public Class mdiChildDiameter
         'ＴＤＬファイル保存処理
         If mdiMain.TDLfileSave(fMeasurementDataCnt) Then
             MsgBox("ファイル保存が正常終了しました。" & vbCrLf & "TDLファイルを確認して下さい。", MsgBoxStyle.Information)
+            Me.Text = gReceptionData(fMeasurementDataCnt).TDLFileName
         End If
-        ' Runs whether or not the save succeeded, so the title shows TDLFileName as it now stands.
-        Me.Text = gReceptionData(fMeasurementDataCnt).TDLFileName
 
     End Sub
 #End Region
@@ -478,8 +480,8 @@ Public Class mdiChildDiameter
                 ' Rounds DataCnt / 24 up to whole pages. Int floors toward minus infinity, so
                 ' negating before and after gives a ceiling: 50 items give Int(-2.08) = -3, times
                 ' -1 = 3 pages, and 48 items give exactly 2. With 0 items Math.Sign is 0, so
-                ' iMaxPage is 0.
-                iMaxPage = Int(Math.Abs(.DataCnt / 24) * -1) * (Math.Sign(.DataCnt / 24) * -1)
+                ' the ceiling is 0 and one page is printed.
+                iMaxPage = Math.Max(Int(Math.Abs(.DataCnt / 24) * -1) * (Math.Sign(.DataCnt / 24) * -1), 1)
                 iPage = 1
                 iEndPage = iMaxPage
 
@@ -498,6 +500,7 @@ Public Class mdiChildDiameter
                 '最大ページ数の設定
                 pDialog.PrinterSettings.FromPage = iPage
                 pDialog.PrinterSettings.ToPage = iMaxPage
+                pDialog.PrinterSettings.MaximumPage = iMaxPage
                 '印刷ダイアログの生成
                 pDialog.UseEXDialog = True
                 If pDialog.ShowDialog() = DialogResult.Cancel Then Exit Sub                 '印刷キャンセルの場合

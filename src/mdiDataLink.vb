@@ -101,11 +101,10 @@ Public Class mdiDataLink
                     fSettingAllowancePuttingOnThickness = gMeasurementInformation.SettingAllowancePuttingOnThickness
                 Else
                     If IsNumeric(wFixPlatingThickness) Then
-                        ' CInt rounds a decimal entry before the range check. So 180.4 is accepted
-                        ' as 180, while 180.6 becomes 181 and falls back to the default. A number
-                        ' beyond Integer range throws and ends the transfer through the outer
-                        ' Catch.
-                        If 0 <= CInt(wFixPlatingThickness) And CInt(wFixPlatingThickness) <= 180 Then
+                        ' A decimal entry is rounded as CInt rounds it before the range check. So
+                        ' 180.4 is accepted as 180, while 180.6 becomes 181 and falls back to the
+                        ' default, as does a number beyond Integer range.
+                        If 0 <= Math.Round(CDbl(wFixPlatingThickness)) And Math.Round(CDbl(wFixPlatingThickness)) <= 180 Then
                             fSettingAllowancePuttingOnThickness = CInt(wFixPlatingThickness)
                         Else
                             fSettingAllowancePuttingOnThickness = gMeasurementInformation.SettingAllowancePuttingOnThickness
@@ -208,14 +207,13 @@ Public Class mdiDataLink
                 wInBuffer = InBuffer
                 If wInBuffer = 0 Then
                     If fReceptionCnt <> 0 Then
-                        ' Once any byte has arrived, an idle poll no longer advances Cnt. From
-                        ' then on the loop ends only when the last two received bytes are FF FF.
+                        ' Once any byte has arrived, the loop ends when the last two received
+                        ' bytes are FF FF, or times out when nothing more arrives.
                         If fReceptionData(fReceptionCnt - 1) = &HFF And fReceptionData(fReceptionCnt - 2) = &HFF Then
                             Exit Function
                         End If
-                    Else
-                        Cnt = Cnt + 1
                     End If
+                    Cnt = Cnt + 1
                 End If
                 If wInBuffer <> 0 Then
                     Cnt = 1
@@ -316,8 +314,7 @@ Public Class mdiDataLink
                     ' + 1 onward. A point takes 17 bytes, and only the first 10 of them are read.
                     k = k + 15
                     ' If the received bytes end before DataCnt points are read, this loop stops
-                    ' without a message. The remaining entries keep their default values,
-                    ' including DataActiveFlg 0.
+                    ' without a message and the record keeps only the points read.
                     Try
                         For i = 0 To .DataCnt - 1
                             .Data(i).DataActiveFlg = 1
@@ -357,6 +354,8 @@ Public Class mdiDataLink
                             k = k + 7 + 10
                         Next
                     Catch ex As Exception
+                        .DataCnt = i
+                        gDefaultData(gMeasurementDataCnt).DataCnt = i
                     End Try
                     .DataActiveCnt = .DataCnt
                     .MeasurementNo = gMeasurementDataCnt
@@ -371,9 +370,8 @@ Public Class mdiDataLink
                     .MaxValue = wMaxValue
                     .MinValue = wMinValue
                     ' This rounds half away from zero, so a total of 25 over 2 points gives 12.5,
-                    ' stored as 13. A record with DataCnt 0 makes this 0 / 0, which CInt rejects,
-                    ' so the whole transfer ends with ErrorCode 0002.
-                    .AverageValue = CInt(Math.Round(wTotal / .DataActiveCnt, MidpointRounding.AwayFromZero))
+                    ' stored as 13. A record with DataCnt 0 gets average 0 and deviation 0.
+                    .AverageValue = CInt(Math.Round(wTotal / Math.Max(.DataActiveCnt, 1), MidpointRounding.AwayFromZero))
                     .MaxValue_MinValue = .MaxValue - .MinValue
 
                     wSubTotal = 0
@@ -385,7 +383,7 @@ Public Class mdiDataLink
                     ' This is the population deviation around the rounded average, rounded to one
                     ' decimal. Values 10 and 13 have average 12, squared deviations 4 + 1 = 5, and
                     ' 5 / 2 = 2.5, whose square root 1.58 is stored as 1.6.
-                    .StandardDeviation = CSng(Math.Round(Math.Sqrt(wSubTotal / .DataCnt) * 10, MidpointRounding.AwayFromZero) / 10)
+                    .StandardDeviation = CSng(Math.Round(Math.Sqrt(wSubTotal / Math.Max(.DataCnt, 1)) * 10, MidpointRounding.AwayFromZero) / 10)
 
                     gDefaultData(gMeasurementDataCnt).DataActiveCnt = .DataActiveCnt
                     gDefaultData(gMeasurementDataCnt).MeasurementNo = .MeasurementNo
@@ -408,10 +406,10 @@ Public Class mdiDataLink
                     ' for FF 01, which starts another record. An index past the buffer also ends
                     ' the loop.
                     For j = 0 To fReceptionCnt - k
-                        If fReceptionData(k + j + 1) = &HFF And fReceptionData(k + j + 2) = &HFF Then
+                        If fReceptionData(k + 1) = &HFF And fReceptionData(k + 2) = &HFF Then
                             wExit = True
                             Exit For
-                        ElseIf fReceptionData(k + j + 1) = &HFF And fReceptionData(k + j + 2) = &H1 Then
+                        ElseIf fReceptionData(k + 1) = &HFF And fReceptionData(k + 2) = &H1 Then
                             wExit = False
                             k = k + 1
                             Exit For
@@ -484,10 +482,10 @@ Public Class mdiDataLink
                 ' This scan has no Try of its own, so running past the buffer fails the whole
                 ' transfer with ErrorCode 0003.
                 For j = 0 To fReceptionCnt - k
-                    If fReceptionData(k + j + 1) = &HFF And fReceptionData(k + j + 2) = &HFF Then
+                    If fReceptionData(k + 1) = &HFF And fReceptionData(k + 2) = &HFF Then
                         wExit = True
                         Exit For
-                    ElseIf fReceptionData(k + j + 1) = &HFF And fReceptionData(k + j + 2) = &H2 Then
+                    ElseIf fReceptionData(k + 1) = &HFF And fReceptionData(k + 2) = &H2 Then
                         wExit = False
                         k = k + 1
                         Exit For

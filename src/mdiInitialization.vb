@@ -27,7 +27,7 @@ Public Class mdiInitialization
                 If IsNumeric(txt許容かぶり厚.Text) = True Then
                     ' And evaluates both sides, and CInt rounds decimals half to even, so ".5" is
                     ' stored as 0 and "1.5" as 2.
-                    If 0 <= CInt(txt許容かぶり厚.Text) And CInt(txt許容かぶり厚.Text) <= 180 Then
+                    If 0 <= Math.Round(CDbl(txt許容かぶり厚.Text)) And Math.Round(CDbl(txt許容かぶり厚.Text)) <= 180 Then
                         gMeasurementInformation.SettingAllowancePuttingOnThickness = CInt(txt許容かぶり厚.Text)
                     Else
                         MsgBox("許容かぶり厚は0～180の間で入力してください。", MsgBoxStyle.Exclamation, "数字入力不正")

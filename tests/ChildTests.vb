@@ -44,6 +44,7 @@ Public Class ChildTests
         '一覧には測定データがすべて並び、入力用の空の行はない
         Assert.Equal({"40", "30"}, wGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
         Assert.Equal(2, wGrid.Rows.Count)
+        gReceptionData(i).SaveFlg = True
         UI(Sub()
                wGrid.CurrentCell = wGrid(0, 1)
                Raise(wGrid, "OnClick", EventArgs.Empty)
@@ -58,6 +59,7 @@ Public Class ChildTests
             Assert.InRange(wDepth, 1, 180)
             Assert.Equal(CInt(wDepth), .Data(1).DataValue)
             Assert.Equal(Math.Max(40, wDepth), .MaxValue)
+            Assert.False(.SaveFlg)
         End With
     End Sub
 
@@ -98,18 +100,24 @@ Public Class ChildTests
     End Sub
 
     <Fact>
-    Public Sub すべてを閉じると未保存のウィンドウだけ確かめ_キャンセルしたものは残る()
+    Public Sub すべてを閉じると未保存のウィンドウだけ確かめ_キャンセルしたものと保存できなかったものは残る()
         Dim wFirst As Integer = gMeasurementDataCnt + 1
         Transfer(Kaburi(51, {40, 41}) & " " & Kaburi(52, {42}) & " FFFF", Type(""), Type(""), Type(""), Press("OK"))
+        Transfer(Suitei(53, {2}) & " FFFF", Type(""), Type(""), Press("OK"))
         '前の試験のウィンドウは保存済みにしておく
         For i As Integer = 1 To wFirst - 1
             gReceptionData(i).SaveFlg = True
         Next
-        UI(Sub() Click(Main().mdiChildInstance, "tmFileMenuすべてを閉じる"), Press("Cancel"), Press("No"))
-        Assert.Equal(2, Seen.Where(Function(s) s.Contains("まだファイル保存されていません")).Count())
+        '保存すると答えてもファイルを選ばなければ閉じない
+        For Each wForm As Form In {Main().mdiChildInstance, Main().mdiChildDiameterInstance}
+            UI(Sub() Click(wForm, "tmFileMenu閉じる"), Press("Yes"), Press("Cancel"))
+            Assert.Contains(wForm, Main().MdiChildren)
+        Next
+        UI(Sub() Click(Main().mdiChildInstance, "tmFileMenuすべてを閉じる"), Press("Cancel"), Press("No"), Press("No"))
+        Assert.Equal(3, Seen.Where(Function(s) s.Contains("まだファイル保存されていません")).Count())
         Dim wLeft = Main().MdiChildren
         Assert.Equal(1, wLeft.Length)
-        Assert.Contains(CInt(wLeft(0).Tag), {wFirst, wFirst + 1})
+        Assert.Contains(CInt(wLeft(0).Tag), {wFirst, wFirst + 1, wFirst + 2})
     End Sub
 
 End Class

@@ -51,4 +51,13 @@ Public Class PrintTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub 測定点のない記録は一ページで印刷を終える()
+        Transfer(Kaburi(43, {}) & " FFFF", Type("試験"), Type("A"), Type("30"), Press("OK"))
+        Transfer(Suitei(44, {}) & " FFFF", Type("試験"), Type("B"), Press("OK"))
+        For Each wForm As Form In {Main().mdiChildInstance, Main().mdiChildDiameterInstance}
+            Assert.Equal(1, Print(wForm).Length)
+        Next
+    End Sub
+
 End Class

@@ -51,7 +51,10 @@ Public Module Program
         For Each a In pAnswers
             Answers.Enqueue(a)
         Next
-        Main().Invoke(pAction)
+        '終わらない操作は止まったままにせず失敗にする
+        Dim wResult As IAsyncResult = Main().BeginInvoke(pAction)
+        Assert.True(wResult.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)), "操作が2分で終わらない")
+        Main().EndInvoke(wResult)
         Assert.Empty(Answers)
     End Sub
 
