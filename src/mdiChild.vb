@@ -21,8 +21,8 @@ Public Class mdiChild
     ''' Set once when the first or last marker is deleted. Nothing in this class sets them back, so
     ''' each end of the series can be deleted only once while the window is open.
     ''' </summary>
-    Private isFirstMakerDeleted As Boolean = False  '最初の鉄筋マーカーを削除中？
-    Private isLastMakerDeleted As Boolean = False   '最後の鉄筋マーカーを削除中？
+    Private isFirstMarkerDeleted As Boolean = False  '最初の鉄筋マーカーを削除中？
+    Private isLastMarkerDeleted As Boolean = False   '最後の鉄筋マーカーを削除中？
 
     ''' <summary>
     ''' Index of this window's record in gReceptionData and gDefaultData. It must be set before Load
@@ -757,7 +757,7 @@ Public Class mdiChild
         fdSub.ShowDialog()
 
         '選択窓でキャンセルボタン時は処理を抜ける
-        If UBound(gJegSelectData) = 0 Then Exit Sub
+        If UBound(gJpegSelectData) = 0 Then Exit Sub
 
         '選択された測定データをJPEG保存
         If mdiMain.AllJpegSave() = True Then
@@ -798,9 +798,9 @@ Public Class mdiChild
                     If e.X >= .Data(i).CoordinatesX And e.X <= .Data(i).CoordinatesX + 15 _
                                                     And e.Y >= .Data(i).CoordinatesY And e.Y <= .Data(i).CoordinatesY + 15 Then
                         '移動Flgチェック　
-                        If i + 1 = 1 And isFirstMakerDeleted = True Then
+                        If i + 1 = 1 And isFirstMarkerDeleted = True Then
                             blAlertFlg = True
-                        ElseIf i + 1 = .DataCnt And isLastMakerDeleted = True Then
+                        ElseIf i + 1 = .DataCnt And isLastMarkerDeleted = True Then
                             blAlertFlg = True
                         Else
                             blAlertFlg = False
@@ -828,16 +828,16 @@ Public Class mdiChild
 
                             If i + 1 = 1 Then
                                 '最初のマーカーが削除された！
-                                isFirstMakerDeleted = True
+                                isFirstMarkerDeleted = True
                             ElseIf i + 1 = .DataCnt Then
                                 '最後のマーカーが削除された！
-                                isLastMakerDeleted = True
+                                isLastMarkerDeleted = True
                             End If
 
                             ' Shifts later readings down and shrinks DataCnt. Indexes and stored
                             ' coordinates after i refer to different readings until DrawPicture
                             ' runs again.
-                            Call DeleateData(i)
+                            Call DeleteData(i)
                         Else
                             If .Data(i).DataActiveFlg = 1 Then
                                 '測定データ無効化チェック
@@ -883,7 +883,7 @@ Public Class mdiChild
     ''' </summary>
     ''' <param name="pDataNo"></param>
     ''' <remarks></remarks>
-    Private Sub DeleateData(ByVal pDataNo As Integer)
+    Private Sub DeleteData(ByVal pDataNo As Integer)
         Dim i As Integer
         Dim iMaxValue As Integer        '最大値
         Dim iMinValue As Integer        '最小値

@@ -447,10 +447,10 @@ Public Class mdiChildDiameter
     Private Sub tmJpegMenuすべてをJPEG保存_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmJpegMenuすべてをJPEG保存.Click
 
         '選択対象データ選択画面表示
-        Dim fSelctForm As mdiSelectForm = New mdiSelectForm
-        fSelctForm.pDataDiscernment = "FF02"                                                        '選択先であることを宣言
-        fSelctForm.ShowDialog()                                                                 '選択対象データ選択画面表示
-        If UBound(gJegSelectData) = 0 Then       '選択されたONのデータがない場合
+        Dim fdSub As mdiSelectForm = New mdiSelectForm
+        fdSub.pDataDiscernment = "FF02"                                                             '選択先であることを宣言
+        fdSub.ShowDialog()                                                                      '選択対象データ選択画面表示
+        If UBound(gJpegSelectData) = 0 Then       '選択されたONのデータがない場合
             Exit Sub
         End If
 

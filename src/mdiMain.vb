@@ -375,7 +375,7 @@ Public Class mdiMain
     End Function
 
     ''' <summary>
-    ''' mdiSelectForm で選ばれた測定データ（gJegSelectData、0 の要素で終わる）を
+    ''' mdiSelectForm で選ばれた測定データ（gJpegSelectData、0 の要素で終わる）を
     ''' 1つのフォルダにウィンドウのタイトル名で保存する
     ''' </summary>
     Public Function AllJpegSave() As Boolean
@@ -384,8 +384,8 @@ Public Class mdiMain
             Using wDialog As New FolderBrowserDialog
                 wDialog.SelectedPath = CurDir()
                 If wDialog.ShowDialog(Me) <> DialogResult.OK Then Exit Function
-                For i As Integer = 0 To UBound(gJegSelectData) - 1
-                    JpegCsvWrite(gJegSelectData(i), IO.Path.Combine(wDialog.SelectedPath, FileTitle(ChildForm(gJegSelectData(i)).Text) & ".jpg"))
+                For i As Integer = 0 To UBound(gJpegSelectData) - 1
+                    JpegCsvWrite(gJpegSelectData(i), IO.Path.Combine(wDialog.SelectedPath, FileTitle(ChildForm(gJpegSelectData(i)).Text) & ".jpg"))
                 Next
             End Using
             AllJpegSave = True

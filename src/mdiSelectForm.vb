@@ -1,9 +1,9 @@
 ''' <summary>
 ''' Dialog that lists the open MDI child windows and passes the measurement counts of the checked
-''' ones out in gJegSelectData.
+''' ones out in gJpegSelectData.
 ''' </summary>
 Public Class mdiSelectForm
-    Private fJegSelectData() As Integer
+    Private fJpegSelectData() As Integer
     Private fDataDiscernment As String
 
     Public Property pDataDiscernment() As String
@@ -19,15 +19,15 @@ Public Class mdiSelectForm
     ''' Every MDI child that is not Nothing must be an mdiChild or be named mdiChildDiameter, or the
     ''' cast fails.
     ''' </summary>
-    Private Sub getChileFormText()
+    Private Sub getChildFormText()
         Dim vForm As Form
         Dim vNo As Long
 
         vNo = 0
 
-        ' fJegSelectData runs parallel to the list items: entry vNo holds the count for item vNo,
+        ' fJpegSelectData runs parallel to the list items: entry vNo holds the count for item vNo,
         ' and one trailing element is left at 0.
-        ReDim fJegSelectData(0)
+        ReDim fJpegSelectData(0)
 
         'MDI子フォーム展開して参照 
         For Each vForm In mdiMain.MdiChildren
@@ -36,14 +36,14 @@ Public Class mdiSelectForm
             End If
             clbSelectData.Items.Add(vForm.Text)
             clbSelectData.SetItemChecked(vNo, True)
-            ReDim Preserve fJegSelectData(vNo + 1)
+            ReDim Preserve fJpegSelectData(vNo + 1)
 
             If vForm.Name.CompareTo("mdiChildDiameter") <> 0 Then
                 'データファイル用
-                fJegSelectData(vNo) = CType(vForm, mdiChild).pMeasurementDataCnt
+                fJpegSelectData(vNo) = CType(vForm, mdiChild).pMeasurementDataCnt
             Else
                 'データファイル用
-                fJegSelectData(vNo) = CType(vForm, mdiChildDiameter).pMeasurementDataCnt
+                fJpegSelectData(vNo) = CType(vForm, mdiChildDiameter).pMeasurementDataCnt
             End If
 
             ' Only forms actually added are counted, so array and list positions stay aligned.
@@ -54,12 +54,12 @@ Public Class mdiSelectForm
     End Sub
 
     Private Sub mdiSelectForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        getChileFormText()
+        getChildFormText()
     End Sub
 
     Private Sub btキャンセル_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btキャンセル.Click
         ' Cancel leaves a single element holding 0, the same shape as OK with nothing checked.
-        ReDim gJegSelectData(0)
+        ReDim gJpegSelectData(0)
         Me.Close()
     End Sub
 
@@ -69,15 +69,15 @@ Public Class mdiSelectForm
 
         vSelectNo = 0
 
-        ReDim gJegSelectData(0)
+        ReDim gJpegSelectData(0)
 
         Try
             For vNo = 0 To clbSelectData.Items.Count - 1
                 If clbSelectData.GetItemChecked(vNo) = True Then
                     ' Each pass grows the array one past the last count, so it always ends with an
                     ' element left at 0.
-                    ReDim Preserve gJegSelectData(vSelectNo + 1)
-                    gJegSelectData(vSelectNo) = fJegSelectData(vNo)
+                    ReDim Preserve gJpegSelectData(vSelectNo + 1)
+                    gJpegSelectData(vSelectNo) = fJpegSelectData(vNo)
                     vSelectNo = vSelectNo + 1
                 End If
             Next

@@ -123,7 +123,7 @@ Public Module modCommon
     Public M1S1toS2 As Long
     Public gMeasurementDataCnt As Integer
     Public gMeasurementDataStartNo As Integer
-    Public gJegSelectData() As Integer
+    Public gJpegSelectData() As Integer
 
     ''' <summary>
     ''' Maps a bar-size index to its code: 0 gives "D06" and 13 gives "D51". Any other index gives
