@@ -887,7 +887,7 @@ Public Class mdiChild
         Dim i As Integer
         Dim iMaxValue As Integer        '最大値
         Dim iMinValue As Integer        '最小値
-        Dim iAverageValue As Integer    '平均値
+        Dim iTotalValue As Integer      '合計値
         Dim dSum As Double              '合計
         Dim iFromCnt As Integer         '移動元カウンタ
         Dim iToCnt As Integer           '移動先カンタ
@@ -934,12 +934,12 @@ Public Class mdiChild
                 '計算処理
                 iMaxValue = -1
                 iMinValue = -1
-                iAverageValue = 0
+                iTotalValue = 0
                 For i = 0 To .DataCnt - 1
                     If .Data(i).DataActiveFlg = 1 Then
                         If iMaxValue = -1 Or iMaxValue < .Data(i).DataValue Then iMaxValue = .Data(i).DataValue
                         If iMinValue = -1 Or iMinValue > .Data(i).DataValue Then iMinValue = .Data(i).DataValue
-                        iAverageValue = iAverageValue + .Data(i).DataValue
+                        iTotalValue = iTotalValue + .Data(i).DataValue
                     End If
                 Next i
                 .MaxValue = iMaxValue
@@ -947,7 +947,7 @@ Public Class mdiChild
                 ' In VB, an Integer sum divided by an Integer count gives a Double, which is then
                 ' rounded half away from zero to a whole millimetre. A sum of 7 over 2 readings
                 ' gives 3.5, stored as 4.
-                .AverageValue = Math.Round(iAverageValue / .DataActiveCnt, MidpointRounding.AwayFromZero)
+                .AverageValue = Math.Round(iTotalValue / .DataActiveCnt, MidpointRounding.AwayFromZero)
                 .MaxValue_MinValue = .MaxValue - .MinValue
 
                 '標準偏差計算
@@ -981,7 +981,7 @@ Public Class mdiChild
         Dim i As Integer
         Dim iMaxValue As Integer        '最大値
         Dim iMinValue As Integer        '最小値
-        Dim iAverageValue As Integer    '平均値
+        Dim iTotalValue As Integer      '合計値
         Dim dSum As Double              '合計
 
         Try
@@ -1001,17 +1001,17 @@ Public Class mdiChild
                 '計算処理
                 iMaxValue = -1
                 iMinValue = -1
-                iAverageValue = 0
+                iTotalValue = 0
                 For i = 0 To .DataCnt - 1
                     If .Data(i).DataActiveFlg = 1 Then
                         If iMaxValue = -1 Or iMaxValue < .Data(i).DataValue Then iMaxValue = .Data(i).DataValue
                         If iMinValue = -1 Or iMinValue > .Data(i).DataValue Then iMinValue = .Data(i).DataValue
-                        iAverageValue = iAverageValue + .Data(i).DataValue
+                        iTotalValue = iTotalValue + .Data(i).DataValue
                     End If
                 Next i
                 .MaxValue = iMaxValue
                 .MinValue = iMinValue
-                .AverageValue = Math.Round(iAverageValue / .DataActiveCnt, MidpointRounding.AwayFromZero)
+                .AverageValue = Math.Round(iTotalValue / .DataActiveCnt, MidpointRounding.AwayFromZero)
                 .MaxValue_MinValue = .MaxValue - .MinValue
 
                 '標準偏差計算
@@ -1342,7 +1342,7 @@ Public Class mdiChild
         Dim i As Integer
         Dim iMaxValue As Integer        '最大値
         Dim iMinValue As Integer        '最小値
-        Dim iAverageValue As Integer    '平均値
+        Dim iTotalValue As Integer      '合計値
         Dim dSum As Double              '合計
 
         Console.WriteLine("dgvMark.CurrentCell.RowIndex = " & dgvMark.CurrentCell?.RowIndex)
@@ -1410,18 +1410,18 @@ Public Class mdiChild
             '計算処理
             iMaxValue = -1
             iMinValue = -1
-            iAverageValue = 0
+            iTotalValue = 0
             With gReceptionData(fMeasurementDataCnt)
                 For i = 0 To .DataCnt - 1
                     If .Data(i).DataActiveFlg = 1 Then
                         If iMaxValue = -1 Or iMaxValue < .Data(i).DataValue Then iMaxValue = .Data(i).DataValue
                         If iMinValue = -1 Or iMinValue > .Data(i).DataValue Then iMinValue = .Data(i).DataValue
-                        iAverageValue = iAverageValue + .Data(i).DataValue
+                        iTotalValue = iTotalValue + .Data(i).DataValue
                     End If
                 Next i
                 .MaxValue = iMaxValue
                 .MinValue = iMinValue
-                .AverageValue = Math.Round(iAverageValue / .DataActiveCnt, MidpointRounding.AwayFromZero)
+                .AverageValue = Math.Round(iTotalValue / .DataActiveCnt, MidpointRounding.AwayFromZero)
                 .MaxValue_MinValue = .MaxValue - .MinValue
 
                 '標準偏差計算

@@ -93,19 +93,19 @@ Public Class mdiDataLink
             ' The marker of the first record alone picks the parser. FF 01 means cover depth and
             ' FF 02 means diameter. Any other marker ends the transfer without a message.
             If fReceptionData(0) = &HFF And fReceptionData(1) = &H1 Then
-                Dim wFixPlatingThickness = InputBox("許容かぶり厚を0～180の半角数字で" & vbCrLf &
-                                                    "入力してください。" & vbCrLf &
-                                                    "未入力の場合や入力値が不正の場合は" & vbCrLf &
-                                                    "初期設定値が設定されます。", "許容かぶり厚入力", "")
-                If Trim(wFixPlatingThickness) = "" Then
+                Dim sData = InputBox("許容かぶり厚を0～180の半角数字で" & vbCrLf &
+                                     "入力してください。" & vbCrLf &
+                                     "未入力の場合や入力値が不正の場合は" & vbCrLf &
+                                     "初期設定値が設定されます。", "許容かぶり厚入力", "")
+                If Trim(sData) = "" Then
                     fSettingAllowancePuttingOnThickness = gMeasurementInformation.SettingAllowancePuttingOnThickness
                 Else
-                    If IsNumeric(wFixPlatingThickness) Then
+                    If IsNumeric(sData) Then
                         ' A decimal entry is rounded as CInt rounds it before the range check. So
                         ' 180.4 is accepted as 180, while 180.6 becomes 181 and falls back to the
                         ' default, as does a number beyond Integer range.
-                        If 0 <= Math.Round(CDbl(wFixPlatingThickness)) And Math.Round(CDbl(wFixPlatingThickness)) <= 180 Then
-                            fSettingAllowancePuttingOnThickness = CInt(wFixPlatingThickness)
+                        If 0 <= Math.Round(CDbl(sData)) And Math.Round(CDbl(sData)) <= 180 Then
+                            fSettingAllowancePuttingOnThickness = CInt(sData)
                         Else
                             fSettingAllowancePuttingOnThickness = gMeasurementInformation.SettingAllowancePuttingOnThickness
                         End If
@@ -579,14 +579,14 @@ Public Class mdiDataLink
 
     Private Function GetComPortName(findName As String) As String
         GetComPortName = ""
-        Dim mac As String() = GetUseComNo2().Split(","c)
-        For Each i As String In mac
+        Dim wCaptions As String() = GetUseComNo2().Split(","c)
+        For Each wCaption As String In wCaptions
             ' The first caption containing findName wins, and the first COM number in that caption
             ' is returned. If nothing matches, the result stays "".
-            If InStr(i, findName) > 0 Then
+            If InStr(wCaption, findName) > 0 Then
                 'Regex.Matchメソッドによって、正規表現にマッチする部分を検索。
                 Dim rep As New Text.RegularExpressions.Regex("(COM[1-9][0-9]?[0-9]?)")
-                Dim m As Text.RegularExpressions.Match = rep.Match(i)
+                Dim m As Text.RegularExpressions.Match = rep.Match(wCaption)
 
                 Do While (m.Success)
                     System.Console.WriteLine(m.Value)

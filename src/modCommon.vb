@@ -282,7 +282,7 @@ Public Module modCommon
     ''' </summary>
     Public Function DepthCal(ByVal pMode As Integer, ByVal pDiameter As String, ByVal pADData1 As Double, ByVal pADData2 As Double, ByVal Extension As Byte) As Long
         Dim i As Long
-        Dim ADData1Log10 As Double
+        Dim ADDataLog10 As Double
         Dim DataDepth As Double
         DepthCal = 0
         Try
@@ -298,11 +298,11 @@ Public Module modCommon
                                 ' a1*125 + b1*25 + c1*5 + d1. A reading of zero or below gives an
                                 ' infinite or NaN log. CLng then throws, and the Catch leaves the
                                 ' result at 0.
-                                ADData1Log10 = Math.Log10(pADData1)
-                                DataDepth = .a1 * (ADData1Log10 ^ 3) + .b1 * (ADData1Log10 ^ 2) + .c1 * ADData1Log10 + .d1
+                                ADDataLog10 = Math.Log10(pADData1)
+                                DataDepth = .a1 * (ADDataLog10 ^ 3) + .b1 * (ADDataLog10 ^ 2) + .c1 * ADDataLog10 + .d1
                             Else
-                                ADData1Log10 = Math.Log10(pADData2)
-                                DataDepth = .a2 * (ADData1Log10 ^ 3) + .b2 * (ADData1Log10 ^ 2) + .c2 * ADData1Log10 + .d2
+                                ADDataLog10 = Math.Log10(pADData2)
+                                DataDepth = .a2 * (ADDataLog10 ^ 3) + .b2 * (ADDataLog10 ^ 2) + .c2 * ADDataLog10 + .d2
                             End If
                             ' The first row matching both Mode and Diameter is used, and any later
                             ' duplicate rows are ignored.
