@@ -120,12 +120,12 @@ Public Class mdiChildDiameter
     Private Function DrawPicture() As Boolean
         DrawPicture = True
         Try
-            Dim sPlace As Integer
-            Dim sBottom As Integer
-            Dim sGG As Graphics
-            Dim Data As Integer
-            sPlace = 120
-            sBottom = 83          '上段の位置
+            Dim iXoffs As Integer
+            Dim iYoffs As Integer
+            Dim g As Graphics
+            Dim i As Integer
+            iXoffs = 120
+            iYoffs = 83          '上段の位置
 
             With gReceptionData(fMeasurementDataCnt)
                 If pbJpeg.Image IsNot Nothing Then pbJpeg.Image.Dispose()
@@ -133,57 +133,57 @@ Public Class mdiChildDiameter
                 ' Each measurement takes a 50-pixel column after the 120-pixel label block, plus a
                 ' 10-pixel margin. For 20 items that is 120 + 1000 + 10 = 1130, so the picture is
                 ' widened and Panel1's AutoScroll lets it be scrolled.
-                If sPlace + 50 * .DataCnt + 10 > pbJpeg.ClientRectangle.Width Then
-                    pbJpeg.Width = sPlace + 50 * .DataCnt + 10
-                    pbJpeg.Image = New Bitmap(sPlace + 50 * .DataCnt + 10, pbJpeg.ClientRectangle.Height)
+                If iXoffs + 50 * .DataCnt + 10 > pbJpeg.ClientRectangle.Width Then
+                    pbJpeg.Width = iXoffs + 50 * .DataCnt + 10
+                    pbJpeg.Image = New Bitmap(iXoffs + 50 * .DataCnt + 10, pbJpeg.ClientRectangle.Height)
                 Else
                     pbJpeg.Image = New Bitmap(pbJpeg.ClientRectangle.Width, pbJpeg.ClientRectangle.Height)
                 End If
 
-                sGG = Graphics.FromImage(pbJpeg.Image)
+                g = Graphics.FromImage(pbJpeg.Image)
 
-                sGG.FillRectangle(Brushes.White, 0, 0, pbJpeg.Image.Width, pbJpeg.Image.Height)
+                g.FillRectangle(Brushes.White, 0, 0, pbJpeg.Image.Width, pbJpeg.Image.Height)
 
-                sGG.DrawString("OBSANIX 鉄測", MSUIGothic9BFnt, Brushes.Black, 10, 10)
-                sGG.DrawLine(BlackPen1, 10, 22, 465, 22)                      '天の罫線
-                sGG.DrawString("ファイル番号", MSUIGothic9BFnt, Brushes.Black, 10, 25)
-                sGG.DrawString(.DataNo, MSUIGothic9RFnt, Brushes.Black, 10, 37)
-                sGG.DrawString("測定日付", MSUIGothic9BFnt, Brushes.Black, 80, 25)
-                sGG.DrawString(.MeasurementDate, MSUIGothic9RFnt, Brushes.Black, 80, 37)
-                sGG.DrawString("作成日付", MSUIGothic9BFnt, Brushes.Black, 160, 25)
-                sGG.DrawString(.MakeDate, MSUIGothic9RFnt, Brushes.Black, 160, 37)
-                sGG.DrawString("測定場所", MSUIGothic9BFnt, Brushes.Black, 240, 25)
-                sGG.DrawString(.MeasurementPlace, MSUIGothic9RFnt, Brushes.Black, 240, 37)
-                sGG.DrawString("測定者", MSUIGothic9BFnt, Brushes.Black, 360, 25)
-                sGG.DrawString(.Measurer, MSUIGothic9RFnt, Brushes.Black, 360, 37)
-                sGG.DrawLine(BlackPen1, 10, 49, 465, 49)                      '下の罫線
+                g.DrawString("OBSANIX 鉄測", MSUIGothic9BFnt, Brushes.Black, 10, 10)
+                g.DrawLine(BlackPen1, 10, 22, 465, 22)                      '天の罫線
+                g.DrawString("ファイル番号", MSUIGothic9BFnt, Brushes.Black, 10, 25)
+                g.DrawString(.DataNo, MSUIGothic9RFnt, Brushes.Black, 10, 37)
+                g.DrawString("測定日付", MSUIGothic9BFnt, Brushes.Black, 80, 25)
+                g.DrawString(.MeasurementDate, MSUIGothic9RFnt, Brushes.Black, 80, 37)
+                g.DrawString("作成日付", MSUIGothic9BFnt, Brushes.Black, 160, 25)
+                g.DrawString(.MakeDate, MSUIGothic9RFnt, Brushes.Black, 160, 37)
+                g.DrawString("測定場所", MSUIGothic9BFnt, Brushes.Black, 240, 25)
+                g.DrawString(.MeasurementPlace, MSUIGothic9RFnt, Brushes.Black, 240, 37)
+                g.DrawString("測定者", MSUIGothic9BFnt, Brushes.Black, 360, 25)
+                g.DrawString(.Measurer, MSUIGothic9RFnt, Brushes.Black, 360, 37)
+                g.DrawLine(BlackPen1, 10, 49, 465, 49)                      '下の罫線
 
-                sGG.FillRectangle(Brushes.LightGray, 10, sBottom - 4, 110, 50)
-                sGG.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, sBottom)
-                sGG.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, sBottom + 25)
+                g.FillRectangle(Brushes.LightGray, 10, iYoffs - 4, 110, 50)
+                g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs)
+                g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs + 25)
 
-                sGG.DrawLine(BlackPen1, 10, sBottom - 4, 120, sBottom - 4)                              '一本目
-                sGG.DrawLine(BlackPen1, 10, sBottom + 25 - 4, 120, sBottom + 25 - 4)                   '二本目
-                sGG.DrawLine(BlackPen1, 10, sBottom + 50 - 4, 120, sBottom + 50 - 4)                   '三本目
-                sGG.DrawLine(BlackPen1, 10, sBottom - 4, 10, sBottom + 50 - 4)                          '左始
-                sGG.DrawLine(BlackPen1, 120, sBottom - 4, 120, sBottom + 50 - 4)                        '左終
+                g.DrawLine(BlackPen1, 10, iYoffs - 4, 120, iYoffs - 4)                              '一本目
+                g.DrawLine(BlackPen1, 10, iYoffs + 25 - 4, 120, iYoffs + 25 - 4)                   '二本目
+                g.DrawLine(BlackPen1, 10, iYoffs + 50 - 4, 120, iYoffs + 50 - 4)                   '三本目
+                g.DrawLine(BlackPen1, 10, iYoffs - 4, 10, iYoffs + 50 - 4)                          '左始
+                g.DrawLine(BlackPen1, 120, iYoffs - 4, 120, iYoffs + 50 - 4)                        '左終
 
-                For Data = 0 To .DataCnt - 1
-                    sGG.FillRectangle(Brushes.LightGray, sPlace + 50 * Data, sBottom - 4, 50, 25)
-                    sGG.DrawString(Format(Data + 1, "00000"), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 50 * Data, sBottom)
+                For i = 0 To .DataCnt - 1
+                    g.FillRectangle(Brushes.LightGray, iXoffs + 50 * i, iYoffs - 4, 50, 25)
+                    g.DrawString(Format(i + 1, "00000"), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 50 * i, iYoffs)
                     ' The diameter text sits 6 pixels further right than the number above it.
-                    sGG.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(Data).Diameter), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 6 + 50 * Data, sBottom + 25)
-                    sGG.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom - 4, sPlace + 50 * (Data + 1), sBottom - 4)      '一本目
-                    sGG.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom + 25 - 4, sPlace + 50 * (Data + 1), sBottom + 25 - 4) '二本目
-                    sGG.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom + 50 - 4, sPlace + 50 * (Data + 1), sBottom + 50 - 4) '三本目
-                    sGG.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom - 4, sPlace + 50 * Data, sBottom + 50 - 4)         '左始
-                    sGG.DrawLine(BlackPen1, sPlace + 50 * (Data + 1), sBottom - 4, sPlace + 50 * (Data + 1), sBottom + 50 - 4) '左終
-                Next Data
+                    g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(i).Diameter), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 6 + 50 * i, iYoffs + 25)
+                    g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs - 4, iXoffs + 50 * (i + 1), iYoffs - 4)      '一本目
+                    g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs + 25 - 4, iXoffs + 50 * (i + 1), iYoffs + 25 - 4) '二本目
+                    g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs + 50 - 4, iXoffs + 50 * (i + 1), iYoffs + 50 - 4) '三本目
+                    g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs - 4, iXoffs + 50 * i, iYoffs + 50 - 4)         '左始
+                    g.DrawLine(BlackPen1, iXoffs + 50 * (i + 1), iYoffs - 4, iXoffs + 50 * (i + 1), iYoffs + 50 - 4) '左終
+                Next i
             End With
 
             ' Only the Graphics is released. The bitmap stays on as pbJpeg.Image and is what the
             ' window shows.
-            sGG.Dispose()
+            g.Dispose()
 
         Catch sysEx As Exception
 
@@ -528,9 +528,9 @@ Public Class mdiChildDiameter
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Try
             Dim g As Graphics                                                                    '○描画オブジェクト
-            Dim sPlace As Integer                                                                '○左側セット
-            Dim sBottom As Integer                                                               '○上下セット
-            Dim Data As Integer                                                                  '○データカウンタ
+            Dim iXoffs As Integer                                                                '○左側セット
+            Dim iYoffs As Integer                                                                '○上下セット
+            Dim i As Integer                                                                     '○データカウンタ
 
 
             pbPrint.Image = Nothing
@@ -539,11 +539,11 @@ Public Class mdiChildDiameter
             pbPrint.Image = New Bitmap(pbPrint.ClientRectangle.Width, pbPrint.ClientRectangle.Height)
             g = Graphics.FromImage(pbPrint.Image)
 
-            Dim sGG As Image = pbPrint.Image
+            Dim pageImage As Image = pbPrint.Image
 
 
-            sPlace = 120
-            sBottom = 80          '上段の位置
+            iXoffs = 120
+            iYoffs = 80          '上段の位置
 
             'セットする先頭と終了データの設定
             With gReceptionData(fMeasurementDataCnt)
@@ -576,145 +576,145 @@ Public Class mdiChildDiameter
                 g.DrawString(.Measurer, MSUIGothic9RFnt, Brushes.Black, 360, 37)
                 g.DrawLine(BlackPen1, 10, 49, 465, 49)                      '下の罫線
 
-                g.FillRectangle(Brushes.LightGray, 10, sBottom - 4, 110, 50)
-                g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, sBottom)
-                g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, sBottom + 25)
+                g.FillRectangle(Brushes.LightGray, 10, iYoffs - 4, 110, 50)
+                g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs)
+                g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs + 25)
 
-                g.DrawLine(BlackPen1, 10, sBottom - 4, 120, sBottom - 4)                              '一本目
-                g.DrawLine(BlackPen1, 10, sBottom + 25 - 4, 120, sBottom + 25 - 4)                   '二本目
-                g.DrawLine(BlackPen1, 10, sBottom + 50 - 4, 120, sBottom + 50 - 4)                   '三本目
-                g.DrawLine(BlackPen1, 10, sBottom - 4, 10, sBottom + 50 - 4)                          '左始
-                g.DrawLine(BlackPen1, 120, sBottom - 4, 120, sBottom + 50 - 4)                        '左終
+                g.DrawLine(BlackPen1, 10, iYoffs - 4, 120, iYoffs - 4)                              '一本目
+                g.DrawLine(BlackPen1, 10, iYoffs + 25 - 4, 120, iYoffs + 25 - 4)                   '二本目
+                g.DrawLine(BlackPen1, 10, iYoffs + 50 - 4, 120, iYoffs + 50 - 4)                   '三本目
+                g.DrawLine(BlackPen1, 10, iYoffs - 4, 10, iYoffs + 50 - 4)                          '左始
+                g.DrawLine(BlackPen1, 120, iYoffs - 4, 120, iYoffs + 50 - 4)                        '左終
 
                 '印刷ページの描画部分
-                For Data = 0 To iDataCnt - 1
+                For i = 0 To iDataCnt - 1
 
                     '1ページ分の１行目の描画
-                    If Data = 6 And Data < iDataCnt - 1 Then
+                    If i = 6 And i < iDataCnt - 1 Then
                         ' Leaves the row after cell 6 only when at least two more items remain.
                         ' When the seventh item is the last one on the page, it is drawn as a
                         ' seventh cell on this row and no second row follows.
                         Exit For
                     Else
-                        g.FillRectangle(Brushes.LightGray, sPlace + 50 * Data, sBottom - 4, 50, 25)
-                        g.DrawString(Format(iStartCnt + Data, "00000"), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 50 * Data, sBottom)
-                        ' Data counts from 0 within the page, and DiameterData is read zero-based.
+                        g.FillRectangle(Brushes.LightGray, iXoffs + 50 * i, iYoffs - 4, 50, 25)
+                        g.DrawString(Format(iStartCnt + i, "00000"), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 50 * i, iYoffs)
+                        ' i counts from 0 within the page, and DiameterData is read zero-based.
                         ' On page 2 the first cell reads index 24 and is labelled 00025.
-                        g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + Data).Diameter), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 6 + 50 * Data, sBottom + 25)
-                        g.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom - 4, sPlace + 50 * (Data + 1), sBottom - 4)      '一本目
-                        g.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom + 25 - 4, sPlace + 50 * (Data + 1), sBottom + 25 - 4) '二本目
-                        g.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom + 50 - 4, sPlace + 50 * (Data + 1), sBottom + 50 - 4) '三本目
-                        g.DrawLine(BlackPen1, sPlace + 50 * Data, sBottom - 4, sPlace + 50 * Data, sBottom + 50 - 4)         '左始
-                        g.DrawLine(BlackPen1, sPlace + 50 * (Data + 1), sBottom - 4, sPlace + 50 * (Data + 1), sBottom + 50 - 4) '左終
+                        g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + i).Diameter), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 6 + 50 * i, iYoffs + 25)
+                        g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs - 4, iXoffs + 50 * (i + 1), iYoffs - 4)      '一本目
+                        g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs + 25 - 4, iXoffs + 50 * (i + 1), iYoffs + 25 - 4) '二本目
+                        g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs + 50 - 4, iXoffs + 50 * (i + 1), iYoffs + 50 - 4) '三本目
+                        g.DrawLine(BlackPen1, iXoffs + 50 * i, iYoffs - 4, iXoffs + 50 * i, iYoffs + 50 - 4)         '左始
+                        g.DrawLine(BlackPen1, iXoffs + 50 * (i + 1), iYoffs - 4, iXoffs + 50 * (i + 1), iYoffs + 50 - 4) '左終
                     End If
-                Next Data
+                Next i
 
-                ' Whether rows 2 to 4 are drawn depends only on the value Data holds after the
+                ' Whether rows 2 to 4 are drawn depends only on the value i holds after the
                 ' loop above. Exit For leaves it at 6, 12 or 18, and a loop that runs to the end
                 ' leaves it at iDataCnt. Any change to the loops must keep those final values.
-                sPlace = 120
-                sBottom = 170          '上段の位置
+                iXoffs = 120
+                iYoffs = 170          '上段の位置
 
                 '1ページ分の２行目の描画
-                If Data = 6 And Data < iDataCnt - 1 Then
-                    g.FillRectangle(Brushes.LightGray, 10, sBottom - 4, 110, 50)
-                    g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, sBottom)
-                    g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, sBottom + 25)
+                If i = 6 And i < iDataCnt - 1 Then
+                    g.FillRectangle(Brushes.LightGray, 10, iYoffs - 4, 110, 50)
+                    g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs)
+                    g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs + 25)
 
-                    g.DrawLine(BlackPen1, 10, sBottom - 4, 120, sBottom - 4)                              '一本目
-                    g.DrawLine(BlackPen1, 10, sBottom + 25 - 4, 120, sBottom + 25 - 4)                   '二本目
-                    g.DrawLine(BlackPen1, 10, sBottom + 50 - 4, 120, sBottom + 50 - 4)                   '三本目
-                    g.DrawLine(BlackPen1, 10, sBottom - 4, 10, sBottom + 50 - 4)                          '左始
-                    g.DrawLine(BlackPen1, 120, sBottom - 4, 120, sBottom + 50 - 4)                        '左終
+                    g.DrawLine(BlackPen1, 10, iYoffs - 4, 120, iYoffs - 4)                              '一本目
+                    g.DrawLine(BlackPen1, 10, iYoffs + 25 - 4, 120, iYoffs + 25 - 4)                   '二本目
+                    g.DrawLine(BlackPen1, 10, iYoffs + 50 - 4, 120, iYoffs + 50 - 4)                   '三本目
+                    g.DrawLine(BlackPen1, 10, iYoffs - 4, 10, iYoffs + 50 - 4)                          '左始
+                    g.DrawLine(BlackPen1, 120, iYoffs - 4, 120, iYoffs + 50 - 4)                        '左終
 
                     '1ページ分の２行目の描画
-                    For Data = 6 To iDataCnt - 1
+                    For i = 6 To iDataCnt - 1
                         ' Same rule as row 1: it stops at 12 only when two or more items remain,
                         ' so a page of 13 items puts its last item as a seventh cell on row 2.
-                        If Data = 12 And Data < iDataCnt - 1 Then
+                        If i = 12 And i < iDataCnt - 1 Then
                             Exit For
                         Else
-                            g.FillRectangle(Brushes.LightGray, sPlace + 50 * (Data - 6), sBottom - 4, 50, 25)
-                            g.DrawString(Format(iStartCnt + Data, "00000"), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 50 * (Data - 6), sBottom)
-                            g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + Data).Diameter), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 6 + 50 * (Data - 6), sBottom + 25)
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 6), sBottom - 4, sPlace + 50 * (Data - 6 + 1), sBottom - 4)      '一本目
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 6), sBottom + 25 - 4, sPlace + 50 * (Data - 6 + 1), sBottom + 25 - 4) '二本目
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 6), sBottom + 50 - 4, sPlace + 50 * (Data - 6 + 1), sBottom + 50 - 4) '三本目
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 6), sBottom - 4, sPlace + 50 * (Data - 6), sBottom + 50 - 4)         '左始
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 6 + 1), sBottom - 4, sPlace + 50 * (Data - 6 + 1), sBottom + 50 - 4) '左終
+                            g.FillRectangle(Brushes.LightGray, iXoffs + 50 * (i - 6), iYoffs - 4, 50, 25)
+                            g.DrawString(Format(iStartCnt + i, "00000"), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 50 * (i - 6), iYoffs)
+                            g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + i).Diameter), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 6 + 50 * (i - 6), iYoffs + 25)
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 6), iYoffs - 4, iXoffs + 50 * (i - 6 + 1), iYoffs - 4)      '一本目
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 6), iYoffs + 25 - 4, iXoffs + 50 * (i - 6 + 1), iYoffs + 25 - 4) '二本目
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 6), iYoffs + 50 - 4, iXoffs + 50 * (i - 6 + 1), iYoffs + 50 - 4) '三本目
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 6), iYoffs - 4, iXoffs + 50 * (i - 6), iYoffs + 50 - 4)         '左始
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 6 + 1), iYoffs - 4, iXoffs + 50 * (i - 6 + 1), iYoffs + 50 - 4) '左終
                         End If
-                    Next Data
+                    Next i
                 End If
 
-                sPlace = 120
-                sBottom = 250          '上段の位置
+                iXoffs = 120
+                iYoffs = 250          '上段の位置
 
                 '1ページ分の３行目の描画
-                If Data = 12 And Data < iDataCnt - 1 Then
-                    g.FillRectangle(Brushes.LightGray, 10, sBottom - 4, 110, 50)
-                    g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, sBottom)
-                    g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, sBottom + 25)
+                If i = 12 And i < iDataCnt - 1 Then
+                    g.FillRectangle(Brushes.LightGray, 10, iYoffs - 4, 110, 50)
+                    g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs)
+                    g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs + 25)
 
-                    g.DrawLine(BlackPen1, 10, sBottom - 4, 120, sBottom - 4)                              '一本目
-                    g.DrawLine(BlackPen1, 10, sBottom + 25 - 4, 120, sBottom + 25 - 4)                   '二本目
-                    g.DrawLine(BlackPen1, 10, sBottom + 50 - 4, 120, sBottom + 50 - 4)                   '三本目
-                    g.DrawLine(BlackPen1, 10, sBottom - 4, 10, sBottom + 50 - 4)                          '左始
-                    g.DrawLine(BlackPen1, 120, sBottom - 4, 120, sBottom + 50 - 4)                        '左終
+                    g.DrawLine(BlackPen1, 10, iYoffs - 4, 120, iYoffs - 4)                              '一本目
+                    g.DrawLine(BlackPen1, 10, iYoffs + 25 - 4, 120, iYoffs + 25 - 4)                   '二本目
+                    g.DrawLine(BlackPen1, 10, iYoffs + 50 - 4, 120, iYoffs + 50 - 4)                   '三本目
+                    g.DrawLine(BlackPen1, 10, iYoffs - 4, 10, iYoffs + 50 - 4)                          '左始
+                    g.DrawLine(BlackPen1, 120, iYoffs - 4, 120, iYoffs + 50 - 4)                        '左終
 
                     '1ページ分の３行目の描画
-                    For Data = 12 To iDataCnt - 1
+                    For i = 12 To iDataCnt - 1
                         ' Same rule again: with exactly 19 items the last one is drawn as a
                         ' seventh cell on row 3 and row 4 is skipped.
-                        If Data = 18 And Data < iDataCnt - 1 Then
+                        If i = 18 And i < iDataCnt - 1 Then
                             Exit For
                         Else
-                            g.FillRectangle(Brushes.LightGray, sPlace + 50 * (Data - 12), sBottom - 4, 50, 25)
-                            g.DrawString(Format(iStartCnt + Data, "00000"), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 50 * (Data - 12), sBottom)
-                            g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + Data).Diameter), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 6 + 50 * (Data - 12), sBottom + 25)
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 12), sBottom - 4, sPlace + 50 * (Data - 12 + 1), sBottom - 4)      '一本目
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 12), sBottom + 25 - 4, sPlace + 50 * (Data - 12 + 1), sBottom + 25 - 4) '二本目
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 12), sBottom + 50 - 4, sPlace + 50 * (Data - 12 + 1), sBottom + 50 - 4) '三本目
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 12), sBottom - 4, sPlace + 50 * (Data - 12), sBottom + 50 - 4)         '左始
-                            g.DrawLine(BlackPen1, sPlace + 50 * (Data - 12 + 1), sBottom - 4, sPlace + 50 * (Data - 12 + 1), sBottom + 50 - 4) '左終
+                            g.FillRectangle(Brushes.LightGray, iXoffs + 50 * (i - 12), iYoffs - 4, 50, 25)
+                            g.DrawString(Format(iStartCnt + i, "00000"), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 50 * (i - 12), iYoffs)
+                            g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + i).Diameter), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 6 + 50 * (i - 12), iYoffs + 25)
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 12), iYoffs - 4, iXoffs + 50 * (i - 12 + 1), iYoffs - 4)      '一本目
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 12), iYoffs + 25 - 4, iXoffs + 50 * (i - 12 + 1), iYoffs + 25 - 4) '二本目
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 12), iYoffs + 50 - 4, iXoffs + 50 * (i - 12 + 1), iYoffs + 50 - 4) '三本目
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 12), iYoffs - 4, iXoffs + 50 * (i - 12), iYoffs + 50 - 4)         '左始
+                            g.DrawLine(BlackPen1, iXoffs + 50 * (i - 12 + 1), iYoffs - 4, iXoffs + 50 * (i - 12 + 1), iYoffs + 50 - 4) '左終
                         End If
-                    Next Data
+                    Next i
                 End If
 
-                sPlace = 120
-                sBottom = 330          '上段の位置
+                iXoffs = 120
+                iYoffs = 330          '上段の位置
 
                 '1ページ分の４行目の描画
-                If Data = 18 And Data < iDataCnt - 1 Then
-                    g.FillRectangle(Brushes.LightGray, 10, sBottom - 4, 110, 50)
-                    g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, sBottom)
-                    g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, sBottom + 25)
+                If i = 18 And i < iDataCnt - 1 Then
+                    g.FillRectangle(Brushes.LightGray, 10, iYoffs - 4, 110, 50)
+                    g.DrawString("Ｎｏ．", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs)
+                    g.DrawString("鉄筋径（規格）", MSUIGothic12RFnt, Brushes.Black, 10, iYoffs + 25)
 
-                    g.DrawLine(BlackPen1, 10, sBottom - 4, 120, sBottom - 4)                              '一本目
-                    g.DrawLine(BlackPen1, 10, sBottom + 25 - 4, 120, sBottom + 25 - 4)                   '二本目
-                    g.DrawLine(BlackPen1, 10, sBottom + 50 - 4, 120, sBottom + 50 - 4)                   '三本目
-                    g.DrawLine(BlackPen1, 10, sBottom - 4, 10, sBottom + 50 - 4)                          '左始
-                    g.DrawLine(BlackPen1, 120, sBottom - 4, 120, sBottom + 50 - 4)                        '左終
+                    g.DrawLine(BlackPen1, 10, iYoffs - 4, 120, iYoffs - 4)                              '一本目
+                    g.DrawLine(BlackPen1, 10, iYoffs + 25 - 4, 120, iYoffs + 25 - 4)                   '二本目
+                    g.DrawLine(BlackPen1, 10, iYoffs + 50 - 4, 120, iYoffs + 50 - 4)                   '三本目
+                    g.DrawLine(BlackPen1, 10, iYoffs - 4, 10, iYoffs + 50 - 4)                          '左始
+                    g.DrawLine(BlackPen1, 120, iYoffs - 4, 120, iYoffs + 50 - 4)                        '左終
 
                     '1ページ分の４行目の描画
-                    For Data = 18 To iDataCnt - 1
+                    For i = 18 To iDataCnt - 1
                         ' Row 4 has no exit test. iDataCnt is at most 24, so this row never holds
                         ' more than six cells.
-                        g.FillRectangle(Brushes.LightGray, sPlace + 50 * (Data - 18), sBottom - 4, 50, 25)
-                        g.DrawString(Format(iStartCnt + Data, "00000"), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 50 * (Data - 18), sBottom)
-                        g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + Data).Diameter), MSUIGothic12RFnt, Brushes.Black, sPlace + 5 + 6 + 50 * (Data - 18), sBottom + 25)
-                        g.DrawLine(BlackPen1, sPlace + 50 * (Data - 18), sBottom - 4, sPlace + 50 * (Data - 18 + 1), sBottom - 4)      '一本目
-                        g.DrawLine(BlackPen1, sPlace + 50 * (Data - 18), sBottom + 25 - 4, sPlace + 50 * (Data - 18 + 1), sBottom + 25 - 4) '二本目
-                        g.DrawLine(BlackPen1, sPlace + 50 * (Data - 18), sBottom + 50 - 4, sPlace + 50 * (Data - 18 + 1), sBottom + 50 - 4) '三本目
-                        g.DrawLine(BlackPen1, sPlace + 50 * (Data - 18), sBottom - 4, sPlace + 50 * (Data - 18), sBottom + 50 - 4)         '左始
-                        g.DrawLine(BlackPen1, sPlace + 50 * (Data - 18 + 1), sBottom - 4, sPlace + 50 * (Data - 18 + 1), sBottom + 50 - 4) '左終
-                    Next Data
+                        g.FillRectangle(Brushes.LightGray, iXoffs + 50 * (i - 18), iYoffs - 4, 50, 25)
+                        g.DrawString(Format(iStartCnt + i, "00000"), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 50 * (i - 18), iYoffs)
+                        g.DrawString(fsExpectationReinforcedConcreteDiameter(.DiameterData(iStartCnt - 1 + i).Diameter), MSUIGothic12RFnt, Brushes.Black, iXoffs + 5 + 6 + 50 * (i - 18), iYoffs + 25)
+                        g.DrawLine(BlackPen1, iXoffs + 50 * (i - 18), iYoffs - 4, iXoffs + 50 * (i - 18 + 1), iYoffs - 4)      '一本目
+                        g.DrawLine(BlackPen1, iXoffs + 50 * (i - 18), iYoffs + 25 - 4, iXoffs + 50 * (i - 18 + 1), iYoffs + 25 - 4) '二本目
+                        g.DrawLine(BlackPen1, iXoffs + 50 * (i - 18), iYoffs + 50 - 4, iXoffs + 50 * (i - 18 + 1), iYoffs + 50 - 4) '三本目
+                        g.DrawLine(BlackPen1, iXoffs + 50 * (i - 18), iYoffs - 4, iXoffs + 50 * (i - 18), iYoffs + 50 - 4)         '左始
+                        g.DrawLine(BlackPen1, iXoffs + 50 * (i - 18 + 1), iYoffs - 4, iXoffs + 50 * (i - 18 + 1), iYoffs + 50 - 4) '左終
+                    Next i
                 End If
 
                 g.DrawString("ページ： " + Format(iPage, "##0") + " / " + Format(iMaxPage, "##0"), MSUIGothic9RFnt, Brushes.Black, 400, 390)
 
                 ' The 480x406 bitmap is stretched to fit the printer's margin rectangle, so every
                 ' drawn coordinate scales with the page.
-                e.Graphics.DrawImage(sGG, e.MarginBounds)
+                e.Graphics.DrawImage(pageImage, e.MarginBounds)
 
                 ' iEndPage is the last page the user chose in the dialog. Printing stops after it
                 ' even when iMaxPage is larger.
@@ -726,10 +726,10 @@ Public Class mdiChildDiameter
                 ' iPage is a class field, so the next PrintPage call for this job draws the
                 ' following page. It is reset only when a new print starts.
                 iPage += 1
-                ' sGG and pbPrint.Image are the same bitmap. It is disposed here, and the next
+                ' pageImage and pbPrint.Image are the same bitmap. It is disposed here, and the next
                 ' page assigns a fresh one before drawing.
                 g.Dispose()
-                sGG.Dispose()
+                pageImage.Dispose()
             End With
 
         Catch sysEx As Exception
