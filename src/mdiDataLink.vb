@@ -330,7 +330,7 @@ Public Class mdiDataLink
                             gDefaultData(gMeasurementDataCnt).Data(i).ADData1 = .Data(i).ADData1
                             gDefaultData(gMeasurementDataCnt).Data(i).ADData2 = .Data(i).ADData2
 
-                            .Data(i).DataValue = CInt("&H" & Hex(fReceptionData(k + 7)))
+                            .Data(i).DataValue = fReceptionData(k + 7)
                             gDefaultData(gMeasurementDataCnt).Data(i).DataValue = .Data(i).DataValue
                             ' DataValue comes from one byte, so it lies in 0 to 255, and -1 marks
                             ' "not set yet". With no points, MaxValue and MinValue stay -1.
@@ -344,9 +344,9 @@ Public Class mdiDataLink
                                 wTotal = wTotal + .Data(i).DataValue
                             End If
 
-                            .Data(i).Mode = CInt("&H" & Hex(fReceptionData(k + 8)))
-                            .Data(i).Diameter = CInt("&H" & Hex(fReceptionData(k + 9)))
-                            .Data(i).ExtensionMode = CByte("&H" & Hex(fReceptionData(k + 10)))
+                            .Data(i).Mode = fReceptionData(k + 8)
+                            .Data(i).Diameter = fReceptionData(k + 9)
+                            .Data(i).ExtensionMode = fReceptionData(k + 10)
                             gDefaultData(gMeasurementDataCnt).Data(i).Mode = .Data(i).Mode
                             gDefaultData(gMeasurementDataCnt).Data(i).Diameter = .Data(i).Diameter
                             gDefaultData(gMeasurementDataCnt).Data(i).ExtensionMode = .Data(i).ExtensionMode
@@ -464,7 +464,7 @@ Public Class mdiDataLink
 
                     k = k + 15
                     For i = 0 To .DataCnt - 1
-                        .DiameterData(i).Diameter = CInt("&H" & Hex(fReceptionData(k + 1)))
+                        .DiameterData(i).Diameter = fReceptionData(k + 1)
                         ' Each diameter point takes 12 bytes, and only its first byte is read.
                         k = k + 8 + 4
                     Next
@@ -563,8 +563,7 @@ Public Class mdiDataLink
         For Each searchObj As System.Management.ManagementObject In mClass.GetInstances()
             Dim propertyName As String = searchObj.GetPropertyValue("Name")
             If Not propertyName Is Nothing Then
-                Dim propertyNameStr As String = propertyName.ToString()
-                If searchName.IsMatch(propertyNameStr) Then
+                If searchName.IsMatch(propertyName) Then
                     If wstr <> "" Then wstr += ","
                     ' Captions are joined with commas, and GetComPortName splits them on commas
                     ' again. A caption that itself contains a comma arrives there in pieces.
