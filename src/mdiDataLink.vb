@@ -27,9 +27,9 @@ Public Class mdiDataLink
 
     Private Sub mdiDataLink_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         COMnClose = 0
-        IniFileWrite("COMPortSetting", "COMPortName", gCOMPortSetting.COMPortName, Application.CommonAppDataPath & "\鉄測DataLinker.ini")
+        IniFileWrite(INI_FILE_DAIKOUMOKU_COM, "COMPortName", gCOMPortSetting.COMPortName, Application.CommonAppDataPath & "\" & INI_FILE)
         ' This stores the characters after "COM" in the label, so "COM12" is written as "12".
-        IniFileWrite("COMPortSetting", "COMPort", Mid(lbCOM.Text, 4), Application.CommonAppDataPath & "\鉄測DataLinker.ini")
+        IniFileWrite(INI_FILE_DAIKOUMOKU_COM, "COMPort", Mid(lbCOM.Text, 4), Application.CommonAppDataPath & "\" & INI_FILE)
     End Sub
 
     Private Sub bt受信処理開始_Click(sender As Object, e As EventArgs) Handles bt受信処理開始.Click

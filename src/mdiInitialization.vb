@@ -54,17 +54,17 @@ Public Class mdiInitialization
 
             '全体共通設定 書き込み
             If Not Trim(txt測定者名.Text) = "" Then
-                IniFileWrite("Common", "Measurer", Mid(gMeasurementInformation.Measurer, 1, 10), Application.CommonAppDataPath & "\鉄測DataLinker.ini")
+                IniFileWrite(INI_FILE_DAIKOUMOKU_COMMON, "Measurer", Mid(gMeasurementInformation.Measurer, 1, 10), Application.CommonAppDataPath & "\" & INI_FILE)
             End If
             If Not Trim(txt測定場所名.Text) = "" Then
-                IniFileWrite("Common", "MeasurementPlace", Mid(gMeasurementInformation.MeasurementPlace, 1, 10), Application.CommonAppDataPath & "\鉄測DataLinker.ini")
+                IniFileWrite(INI_FILE_DAIKOUMOKU_COMMON, "MeasurementPlace", Mid(gMeasurementInformation.MeasurementPlace, 1, 10), Application.CommonAppDataPath & "\" & INI_FILE)
             End If
             ' These are the same checks as above, so only a validated value is written.
             If (Not Trim(txt許容かぶり厚.Text) = "") AndAlso IsNumeric(txt許容かぶり厚.Text) Then
-                IniFileWrite("Common", "SettingAllowancePuttingOnThickness", gMeasurementInformation.SettingAllowancePuttingOnThickness, Application.CommonAppDataPath & "\鉄測DataLinker.ini")
+                IniFileWrite(INI_FILE_DAIKOUMOKU_COMMON, "SettingAllowancePuttingOnThickness", gMeasurementInformation.SettingAllowancePuttingOnThickness, Application.CommonAppDataPath & "\" & INI_FILE)
             End If
             'JPEG
-            IniFileWrite("Common", "CSVSaveOnOffFlg", gJpegSaveSetting.CSVSaveOnOffFlg, Application.CommonAppDataPath & "\鉄測DataLinker.ini")
+            IniFileWrite(INI_FILE_DAIKOUMOKU_COMMON, "CSVSaveOnOffFlg", gJpegSaveSetting.CSVSaveOnOffFlg, Application.CommonAppDataPath & "\" & INI_FILE)
 
             MsgBox("正常に設定されました。", MsgBoxStyle.Information)
 
