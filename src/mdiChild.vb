@@ -912,6 +912,7 @@ Public Class mdiChild
                     .Data(iToCnt).CoordinatesX = .Data(iFromCnt).CoordinatesX              'Ｘ位置
                     .Data(iToCnt).CoordinatesY = .Data(iFromCnt).CoordinatesY              'Ｙ位置
                     .Data(iToCnt).ExtensionMode = .Data(iFromCnt).ExtensionMode            '鉄筋径不一致かぶり拡張モード
+                    gDefaultData(fMeasurementDataCnt).Data(iToCnt) = gDefaultData(fMeasurementDataCnt).Data(iFromCnt)  '受信時の値
                     iToCnt += 1
                     iFromCnt += 1
                 Next i

@@ -38,29 +38,38 @@ Public Class ChildTests
 
     <Fact>
     Public Sub 一覧で鉄筋径を変えるとかぶり厚を換算し直す()
-        Dim wForm As mdiChild = Open({40, 30})
+        Dim wForm As mdiChild = Open({40, 30, 50})
         Dim i As Integer = wForm.pMeasurementDataCnt
         Dim wGrid = Find(Of DataGridView)(wForm, "dgvMark")
+        '一覧の行を押し、鉄筋径の欄の pIndex 番目を選んで OK を押す
+        Dim ChangeDiameter = Sub(pRow As Integer, pIndex As Integer)
+                                 UI(Sub()
+                                        wGrid.CurrentCell = wGrid(0, pRow)
+                                        Raise(wGrid, "OnClick", EventArgs.Empty)
+                                    End Sub,
+                                    Sub(f)
+                                        Find(Of ComboBox)(f, "cbDiameter").SelectedIndex = pIndex
+                                        Press("OK")(f)
+                                    End Sub)
+                             End Sub
         '一覧には測定データがすべて並び、入力用の空の行はない
-        Assert.Equal({"40", "30"}, wGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
-        Assert.Equal(2, wGrid.Rows.Count)
+        Assert.Equal({"40", "30", "50"}, wGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+        Assert.Equal(3, wGrid.Rows.Count)
         gReceptionData(i).SaveFlg = True
-        UI(Sub()
-               wGrid.CurrentCell = wGrid(0, 1)
-               Raise(wGrid, "OnClick", EventArgs.Empty)
-           End Sub,
-           Sub(f)
-               Find(Of ComboBox)(f, "cbDiameter").SelectedIndex = 5
-               Press("OK")(f)
-           End Sub)
+        ChangeDiameter(1, 5)
         With gReceptionData(i)
             Assert.Equal(6, .Data(1).Diameter)
             Dim wDepth As Long = DepthCal(1, "D22", .Data(1).ADData1, .Data(1).ADData2, 0)
             Assert.InRange(wDepth, 1, 180)
             Assert.Equal(CInt(wDepth), .Data(1).DataValue)
-            Assert.Equal(Math.Max(40, wDepth), .MaxValue)
+            Assert.Equal(Math.Max(50, wDepth), .MaxValue)
             Assert.False(.SaveFlg)
         End With
+        '先頭を削除した後、後ろの行の鉄筋径を変えて受信時の D13 に戻すと、その行の受信時の値になる
+        ClickMarker(wForm, 0, Press("Yes"))
+        ChangeDiameter(1, 5)
+        ChangeDiameter(1, 2)
+        Assert.Equal({3, 50}, {gReceptionData(i).Data(1).Diameter, gReceptionData(i).Data(1).DataValue})
     End Sub
 
     <Fact>
